@@ -260,9 +260,11 @@ Namespace SystemDefWrap
             Return -1
         End Function
 
-        ''' <summary>1 if serial port "COM" &amp; intPortNo exists on this machine, else 0.</summary>
+        ''' <summary>1 if serial port "COM" &amp; intPortNo exists on this machine (or in the working folder), else 0.</summary>
         Public Function CheckCommNo(ByVal intPortNo As Integer) As Integer
             Dim strName As String = "COM" & intPortNo.ToString()
+            ' Under Mono the port is opened as this path in the working folder (e.g. a link to a tty).
+            If System.IO.File.Exists(strName) Then Return 1
             For Each strPort As String In System.IO.Ports.SerialPort.GetPortNames()
                 If String.Compare(strPort, strName, StringComparison.OrdinalIgnoreCase) = 0 Then Return 1
             Next

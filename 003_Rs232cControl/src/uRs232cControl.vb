@@ -51,6 +51,8 @@ Public Class uRs232cControl
     ''' </summary>
     ''' <remarks></remarks>
     Private mobjPort As SerialPort
+    ''' <summary> 受信ポーリング(Mono は DataReceived を発生しないため) </summary>
+    Private WithEvents tmrRecvPoll As New Timer With {.Interval = 10}
     ''' <summary>
     ''' 受信データバッファ
     ''' </summary>
@@ -225,8 +227,10 @@ Public Class uRs232cControl
                     Me.mobjPort.Open()
                     Me.mobjPort.DtrEnable = True
                     Me.mobjPort.RtsEnable = True
+                    If (Type.GetType("Mono.Runtime") IsNot Nothing) Then Me.tmrRecvPoll.Start()
                 Else
                     '通信ポートクローズ
+                    Me.tmrRecvPoll.Stop()
                     Me.mobjPort.Close()
                     Me.mobjPort.Dispose()
                     'バッファのクリア
@@ -541,6 +545,13 @@ Public Class uRs232cControl
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' 受信ポーリング(ポートオープン中、受信待ちのデータを受信イベントのハンドラへ渡す)
+    ''' </summary>
+    Private Sub tmrRecvPoll_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrRecvPoll.Tick
+        If (Me.mobjPort.IsOpen = True) Then Me.SerialPort_DataReceived(sender, Nothing)
     End Sub
 
     ''' <summary>
