@@ -795,6 +795,85 @@ Public Class uMainControl
         End If
     End Function
     ''' <summary>
+    ''' Reads the program back: for each pattern "  W", RPN and RPP (at step 01), then SSV, STI, TS1
+    ''' and TS2 for each step. Odd counts send the next read, even counts store the reply and move
+    ''' on; a call without the expected reply (the NAK "continue" path) leaves the item empty.
+    ''' </summary>
+    Private Sub DoGetProgram(Optional ByVal strCmd As String = "", Optional ByVal strData As String = "")
+        If mintMainStatus <> MAIN_STATE.GetProgram Then Return
+
+        Dim strPattCmd() As String = {"  W", "RPN", "RPP"}
+        Dim strStepCmd() As String = {"SSV", "STI", "TS1", "TS2"}
+        Dim intPerPatt As Integer = strPattCmd.Length + mintStepMax * strStepCmd.Length
+        Dim intTotal As Integer = mintPatternMax * intPerPatt
+        Dim intItem As Integer
+        Dim intIdx As Integer
+        Dim strItemCmd As String
+
+        mintLoopCount = mintLoopCount + 1
+        intItem = (mintLoopCount - 1) \ 2
+        If intItem >= intTotal Then
+            mintMainStatus = MAIN_STATE.Idle
+            RaiseEvent OnGetProgramComplete(mudtPattInfo, mudtStepInfo)
+            Return
+        End If
+
+        mintPattern = intItem \ intPerPatt + 1
+        intIdx = intItem Mod intPerPatt
+        If intIdx < strPattCmd.Length Then
+            mintStep = 1
+            strItemCmd = strPattCmd(intIdx)
+        Else
+            intIdx = intIdx - strPattCmd.Length
+            mintStep = intIdx \ strStepCmd.Length + 1
+            strItemCmd = strStepCmd(intIdx Mod strStepCmd.Length)
+        End If
+
+        If mintLoopCount Mod 2 = 1 Then
+            If ctrlRs232c.SendReadRequest(ADDR, strItemCmd, mintPattern, mintStep) = 1 Then
+                Debug.WriteLine("DoGetProgram Send[" & strItemCmd & Format(mintPattern, "00") & Format(mintStep, "00") & "]")
+            Else
+                RaiseEvent OnGetProgramError(strItemCmd, mintPattern, mintStep)
+                mintLoopCount = mintLoopCount + 1
+                Call tmrDoKicker.Start()
+            End If
+            Return
+        End If
+
+        If strCmd = strItemCmd Then
+            ' A reply that echoes the pattern and step before the value is cut to the value.
+            If strData.Length = 9 AndAlso strData.StartsWith(Format(mintPattern, "00") & Format(mintStep, "00")) Then
+                strData = strData.Substring(4)
+            End If
+            Select Case strItemCmd
+                Case "  W"
+                    mudtPattInfo(mintPattern - 1).strCmdWait = strCmd
+                    mudtPattInfo(mintPattern - 1).strWait = strData
+                    mudtPattInfo(mintPattern - 1).intSelWait = 1
+                Case "RPN"
+                    mudtPattInfo(mintPattern - 1).strCmdRunTimes = strCmd
+                    mudtPattInfo(mintPattern - 1).strRunTimes = strData
+                    mudtPattInfo(mintPattern - 1).intSelRunTimes = 1
+                Case "RPP"
+                    mudtPattInfo(mintPattern - 1).strCmdLinkPattNo = strCmd
+                    mudtPattInfo(mintPattern - 1).strLinkPattNo = strData
+                    mudtPattInfo(mintPattern - 1).intSelLinkPattNo = 1
+                Case "SSV"
+                    mudtStepInfo(mintPattern - 1, mintStep - 1).strSetTemp = strData
+                Case "STI"
+                    mudtStepInfo(mintPattern - 1, mintStep - 1).strSetTime = strData
+                Case "TS1"
+                    mudtStepInfo(mintPattern - 1, mintStep - 1).strTimer1 = strData
+                Case "TS2"
+                    mudtStepInfo(mintPattern - 1, mintStep - 1).strTimer2 = strData
+            End Select
+        Else
+            Debug.WriteLine("DoGetProgram コマンドエラー Send = " & strItemCmd & " : Recv = " & strCmd)
+        End If
+        RaiseEvent OnProgresStatusChanged(intItem + 1, intTotal)
+        Call tmrDoKicker.Start()
+    End Sub
+    ''' <summary>
     ''' Writes the pattern settings first, then the step data in ProgramData, and ends with the STR
     ''' save command.
     ''' </summary>
