@@ -1,0 +1,162 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports SystemDef.SystemDefWrap
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Real exchanges over the serial link: the program's own uMainControl / uRs232cControl open
+' COM<n> in the working folder, a link to the pty of the instrument stand-in
+' (stubs/instrument/instrument.py), and talk to it. Each test uses its own port number.
+Public Class SerialLinkTests
+    Implements IDisposable
+
+    Private mobjInstrument As Process
+    Private ReadOnly mfrmHost As New Form
+
+    ' Starts the stand-in with COM<intPort> in the working folder and waits for the link.
+    Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
+        Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(strDir, "App.slnx"))
+            strDir = Path.GetDirectoryName(strDir.TrimEnd("/"c, "\"c))
+        Loop
+        Dim objInfo As New ProcessStartInfo("python3", _
+            """" & Path.Combine(strDir, "stubs", "instrument", "instrument.py") & """ --stdin --dir """ & _
+            Environment.CurrentDirectory & """ --port " & intPort & " " & strArgs)
+        File.Delete("COM" & intPort) ' a link left by an aborted run
+        objInfo.UseShellExecute = False
+        objInfo.RedirectStandardInput = True
+        mobjInstrument = Process.Start(objInfo)
+        Assert.True(WaitFor(Function() File.Exists("COM" & intPort), 5000), "the stand-in made no COM" & intPort)
+    End Sub
+
+    Private Shared Function Settings(ByVal intPort As Integer, ByVal intAddr As Integer, ByVal intBcc As Integer) As cSystemDef.COM_SETTINGS
+        Dim udt As cSystemDef.COM_SETTINGS
+        udt.intPortNo = intPort : udt.intAddr = intAddr : udt.intBcc = intBcc
+        udt.intBaudrate = 9600 : udt.intDataLen = 8 : udt.strParity = "N" : udt.intStopBit = 2
+        udt.intTimeOut = 1000 : udt.intMaxRetry = 1 : udt.intRetryInterval = 1000
+        Return udt
+    End Function
+
+    ' Shows the control on a form (replies come back through BeginInvoke) and opens its port.
+    Private Function Host(Of T As Control)(ByVal ctrl As T) As T
+        mfrmHost.Controls.Add(ctrl)
+        mfrmHost.Show()
+        Return ctrl
+    End Function
+
+    ' WinForms timers need a message loop: pump it while waiting.
+    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
+        Dim objWatch As Stopwatch = Stopwatch.StartNew()
+        Do Until fnDone()
+            If objWatch.ElapsedMilliseconds > intMs Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub StandInPortIsListed()
+        Dim clsSysDef As New cSystemDef
+        StartInstrument(40, "")
+        Assert.Equal(1, clsSysDef.CheckCommNo(40))
+        StopInstrument()
+        Assert.Equal(0, clsSysDef.CheckCommNo(40))
+    End Sub
+
+    <Fact>
+    Public Sub ReadTypeGivesTheInstrumentsVersionAndModel()
+        StartInstrument(41, "--set VER=V2.34")
+        Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
+        ctrl.ComSettings = Settings(41, 1, 1)
+        Dim strVer As String = Nothing, strType As String = Nothing
+        AddHandler ctrl.OnReadTypeComplete, Sub(v, t)
+                                                strVer = v : strType = t
+                                            End Sub
+        Assert.Equal(1, ctrl.ExecReadType())
+        Assert.True(WaitFor(Function() strType IsNot Nothing, 5000), "no OnReadTypeComplete")
+        Assert.Equal("V2.34", strVer)
+        Assert.Equal("TTM-339 -RP", strType)
+    End Sub
+
+    <Fact>
+    Public Sub MakerSettingsReadAtStartComeFromTheInstrument()
+        StartInstrument(42, "--set O3F=00006 --set DP=00002")
+        Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
+        ctrl.ComSettings = Settings(42, 1, 1)
+        Dim strCmd() As String = {"O1F", "O2F", "O3F", "O4F", "O5F", "O6F", "O7F", " DP", "SLH", "SLL"}
+        Dim strData() As String = Nothing
+        AddHandler ctrl.OnReadMakerSettingComplete, Sub(c, d) strData = d
+        Assert.Equal(1, ctrl.ExecReadMakerSetting(strCmd))
+        Assert.True(WaitFor(Function() strData IsNot Nothing, 5000), "no OnReadMakerSettingComplete")
+        Assert.Equal("00006", strData(2))
+        Assert.Equal("00002", strData(7))
+        Assert.Equal("-0500", strData(9))
+    End Sub
+
+    <Fact>
+    Public Sub WrittenParameterIsReadBack()
+        StartInstrument(43, "--bcc 0")
+        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
+        ctrl.ComSettings = Settings(43, 1, 0)
+        ctrl.CtrlEnabled = True
+        Assert.True(ctrl.CtrlEnabled)
+        Dim blnWritten As Boolean, strRead As String = Nothing
+        AddHandler ctrl.OnWriteResponse, Sub() blnWritten = True
+        AddHandler ctrl.OnReadResponse, Sub(c, d) strRead = c & "=" & d
+        Assert.Equal(1, ctrl.SendWriteRequest(1, " PS", "00003"))
+        Assert.True(WaitFor(Function() blnWritten, 3000), "no OnWriteResponse")
+        Assert.Equal(1, ctrl.SendReadRequest(1, " PS"))
+        Assert.True(WaitFor(Function() strRead IsNot Nothing, 3000), "no OnReadResponse")
+        Assert.Equal(" PS=00003", strRead)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownCommandIsRefusedWithNak()
+        StartInstrument(44, "")
+        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
+        ctrl.ComSettings = Settings(44, 1, 1)
+        ctrl.CtrlEnabled = True
+        Dim strErr As String = Nothing
+        AddHandler ctrl.OnErrorResponse, Sub(n, c) strErr = n & ":" & c
+        Assert.Equal(1, ctrl.SendReadRequest(1, "XYZ"))
+        Assert.True(WaitFor(Function() strErr IsNot Nothing, 3000), "no OnErrorResponse")
+        Assert.Equal("1:XYZ", strErr)
+    End Sub
+
+    <Fact>
+    Public Sub OtherAddressTimesOut()
+        StartInstrument(45, "--addr 2")
+        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
+        Dim udt As cSystemDef.COM_SETTINGS = Settings(45, 1, 1)
+        udt.intTimeOut = 300
+        ctrl.ComSettings = udt
+        ctrl.CtrlEnabled = True
+        Dim intSent As Integer, blnTimeOut As Boolean, blnAnswered As Boolean
+        AddHandler ctrl.OnSendComplete, Sub(s) intSent += 1
+        AddHandler ctrl.OnResponseTimeOut, Sub(s) blnTimeOut = True
+        AddHandler ctrl.OnReceivedComplete, Sub(s) blnAnswered = True
+        Assert.Equal(1, ctrl.SendReadRequest(1, "PV1"))
+        Assert.True(WaitFor(Function() blnTimeOut, 3000), "no OnResponseTimeOut")
+        Assert.Equal(2, intSent)
+        Assert.False(blnAnswered)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each ctrl As Control In mfrmHost.Controls
+            If TypeOf ctrl Is Rs232cControl.uRs232cControl Then DirectCast(ctrl, Rs232cControl.uRs232cControl).CtrlEnabled = False
+            If TypeOf ctrl Is MainControl.uMainControl Then DirectCast(ctrl, MainControl.uMainControl).CtrlEnabled = False
+        Next
+        mfrmHost.Dispose()
+        StopInstrument()
+    End Sub
+
+    ' The stand-in ends, and removes its link, when its standard input closes.
+    Private Sub StopInstrument()
+        If mobjInstrument Is Nothing Then Return
+        mobjInstrument.StandardInput.Close()
+        If Not mobjInstrument.WaitForExit(3000) Then mobjInstrument.Kill()
+        mobjInstrument = Nothing
+    End Sub
+
+End Class
