@@ -44,6 +44,27 @@ Public Class SerialLinkTests
         Return ctrl
     End Function
 
+    ' Starts the stand-in and opens a bare uRs232cControl at address 1 on its port.
+    Private Function OpenLink(ByVal intPort As Integer, ByVal strArgs As String, ByVal intBcc As Integer, _
+                              Optional ByVal intTimeOut As Integer = 1000) As Rs232cControl.uRs232cControl
+        StartInstrument(intPort, strArgs)
+        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
+        Dim udt As cSystemDef.COM_SETTINGS = Settings(intPort, 1, intBcc)
+        udt.intTimeOut = intTimeOut
+        ctrl.ComSettings = udt
+        ctrl.CtrlEnabled = True
+        Assert.True(ctrl.CtrlEnabled, "COM" & intPort & " did not open")
+        Return ctrl
+    End Function
+
+    ' Starts the stand-in and gives a uMainControl set to address 1 (with BCC) on its port.
+    Private Function OpenMain(ByVal intPort As Integer, ByVal strArgs As String) As MainControl.uMainControl
+        StartInstrument(intPort, strArgs)
+        Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
+        ctrl.ComSettings = Settings(intPort, 1, 1)
+        Return ctrl
+    End Function
+
     ' WinForms timers need a message loop: pump it while waiting.
     Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
         Dim objWatch As Stopwatch = Stopwatch.StartNew()
@@ -66,9 +87,7 @@ Public Class SerialLinkTests
 
     <Fact>
     Public Sub ReadTypeGivesTheInstrumentsVersionAndModel()
-        StartInstrument(41, "--set VER=V2.34")
-        Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
-        ctrl.ComSettings = Settings(41, 1, 1)
+        Dim ctrl As MainControl.uMainControl = OpenMain(41, "--set VER=V2.34")
         Dim strVer As String = Nothing, strType As String = Nothing
         AddHandler ctrl.OnReadTypeComplete, Sub(v, t)
                                                 strVer = v : strType = t
@@ -81,9 +100,7 @@ Public Class SerialLinkTests
 
     <Fact>
     Public Sub MakerSettingsReadAtStartComeFromTheInstrument()
-        StartInstrument(42, "--set O3F=00006 --set DP=00002")
-        Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
-        ctrl.ComSettings = Settings(42, 1, 1)
+        Dim ctrl As MainControl.uMainControl = OpenMain(42, "--set O3F=00006 --set DP=00002")
         Dim strCmd() As String = {"O1F", "O2F", "O3F", "O4F", "O5F", "O6F", "O7F", " DP", "SLH", "SLL"}
         Dim strData() As String = Nothing
         AddHandler ctrl.OnReadMakerSettingComplete, Sub(c, d) strData = d
@@ -96,11 +113,7 @@ Public Class SerialLinkTests
 
     <Fact>
     Public Sub WrittenParameterIsReadBack()
-        StartInstrument(43, "--bcc 0")
-        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
-        ctrl.ComSettings = Settings(43, 1, 0)
-        ctrl.CtrlEnabled = True
-        Assert.True(ctrl.CtrlEnabled)
+        Dim ctrl As Rs232cControl.uRs232cControl = OpenLink(43, "--bcc 0", 0)
         Dim blnWritten As Boolean, strRead As String = Nothing
         AddHandler ctrl.OnWriteResponse, Sub() blnWritten = True
         AddHandler ctrl.OnReadResponse, Sub(c, d) strRead = c & "=" & d
@@ -113,10 +126,7 @@ Public Class SerialLinkTests
 
     <Fact>
     Public Sub UnknownCommandIsRefusedWithNak()
-        StartInstrument(44, "")
-        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
-        ctrl.ComSettings = Settings(44, 1, 1)
-        ctrl.CtrlEnabled = True
+        Dim ctrl As Rs232cControl.uRs232cControl = OpenLink(44, "", 1)
         Dim strErr As String = Nothing
         AddHandler ctrl.OnErrorResponse, Sub(n, c) strErr = n & ":" & c
         Assert.Equal(1, ctrl.SendReadRequest(1, "XYZ"))
@@ -126,12 +136,7 @@ Public Class SerialLinkTests
 
     <Fact>
     Public Sub OtherAddressTimesOut()
-        StartInstrument(45, "--addr 2")
-        Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
-        Dim udt As cSystemDef.COM_SETTINGS = Settings(45, 1, 1)
-        udt.intTimeOut = 300
-        ctrl.ComSettings = udt
-        ctrl.CtrlEnabled = True
+        Dim ctrl As Rs232cControl.uRs232cControl = OpenLink(45, "--addr 2", 1, 300)
         Dim intSent As Integer, blnTimeOut As Boolean, blnAnswered As Boolean
         AddHandler ctrl.OnSendComplete, Sub(s) intSent += 1
         AddHandler ctrl.OnResponseTimeOut, Sub(s) blnTimeOut = True
