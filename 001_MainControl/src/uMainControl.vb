@@ -1608,8 +1608,8 @@ Public Class uMainControl
             Case 6
                 If strCmd = mstrTrendCmd(mintCmdIdx) Then
                     mstrReadData(mintCmdIdx) = strData
-                Else
-
+                ElseIf strCmd <> String.Empty Then
+                    ' A call without a reply comes after a NAK or a time-out, whose marker stays.
                     mstrReadData(mintCmdIdx) = String.Empty
                     Debug.WriteLine("DoGetTrend コマンドエラー Send = " & mstrTrendCmd(mintCmdIdx) & " : Recv = " & strCmd)
                 End If
@@ -1758,8 +1758,8 @@ Public Class uMainControl
 
 
                     Else
-                        Call DoSetParam()
                         mintNakState(mintCmdIdx) = mintNakState(mintCmdIdx) + 1
+                        Call DoSetParam()
                     End If
                 Else
                     RaiseEvent OnSetParamError(strErrCmd)

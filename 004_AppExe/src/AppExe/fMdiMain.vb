@@ -2056,6 +2056,7 @@ Public Class fMdiMain
         End If
 
         If MessageBox.Show(strMsg, strTitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
+            If ctrlMain.ExecAtCommand(1) = 1 Then ControlEnabled = False
         End If
 
     End Sub
@@ -2078,6 +2079,7 @@ Public Class fMdiMain
         End If
 
         If MessageBox.Show(strMsg, strTitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
+            If ctrlMain.ExecAtCommand(0) = 1 Then ControlEnabled = False
         End If
     End Sub
 #End Region
@@ -2085,6 +2087,7 @@ Public Class fMdiMain
 #Region "ボタンバーヘルプボタンクリック時の処理"
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
      Handles btnHelp.Click
+        Process.Start(gstrManualFile)
     End Sub
 #End Region
 
