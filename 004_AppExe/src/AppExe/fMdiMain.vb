@@ -814,7 +814,7 @@ Public Class fMdiMain
 
         ReDim intBlindState(0)
         ' Slot 0 always belongs to PV1 and comes from the communication settings page.
-        intBlindState(0) = frmComSettings.CmdBlind("PV1")
+        intBlindState(0) = frmComSettings.BlindState("PV1")
 
         j = intBlindState.Length
         ' Each block is sized by the command list but filled from the form's BlindState. If
@@ -1065,10 +1065,10 @@ Public Class fMdiMain
         ' Both languages share the HELP_TIF and MANUAL_FILE keys, and SetXmlFile writes the
         ' current path back under them.
         If gintOsLanguage = OS_LANGUAGE.JPN Then
-            gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", Application.StartupPath & "\user_m.tif")
+            gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", IO.Path.Combine(Application.StartupPath, "user_m.tif"))
             gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", Application.StartupPath & "\WelveDorManual.pdf")
         Else
-            gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", Application.StartupPath & "\user_m_e.tif")
+            gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", IO.Path.Combine(Application.StartupPath, "user_m_e.tif"))
             gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", Application.StartupPath & "\WelveDorManual_e.pdf")
         End If
     End Sub
@@ -1335,7 +1335,7 @@ Public Class fMdiMain
             mrdoFunc(5).BackColor = Color.Lime
         End If
         frmProg = DirectCast(gfrmMdiChild(2), fWndProg)
-        intIdx = Array.IndexOf(fWndProg.GetCommand, strCommand)
+        intIdx = Array.IndexOf(frmProg.GetCommand, strCommand)
         If intIdx >= 0 Then
             mrdoFunc(2).BackColor = Color.Lime
         End If
@@ -1370,7 +1370,7 @@ Public Class fMdiMain
             mrdoFunc(5).BackColor = Color.Red
         End If
         frmProg = DirectCast(gfrmMdiChild(2), fWndProg)
-        intIdx = Array.IndexOf(fWndProg.GetCommand, strCommand)
+        intIdx = Array.IndexOf(frmProg.GetCommand, strCommand)
         If intIdx >= 0 Then
             mrdoFunc(2).BackColor = Color.Red
         End If

@@ -59,8 +59,8 @@ Partial Class fWndComSettings
         Me.cboBlind = New System.Windows.Forms.ComboBox
         Me.chkBlindAll = New System.Windows.Forms.CheckBox
         Me.grp07 = New System.Windows.Forms.GroupBox
-        Me.ctrlSndStatus = New Rs232cControl.uLampControl
-        Me.ctrlErrStatus = New Rs232cControl.uLampControl
+        Me.ctrlSndStatus = New uLampControl
+        Me.ctrlErrStatus = New uLampControl
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.lblRcvData = New System.Windows.Forms.Label
@@ -728,7 +728,7 @@ Partial Class fWndComSettings
     Friend WithEvents btnSndCmd As System.Windows.Forms.Button
     Friend WithEvents cboBlind As System.Windows.Forms.ComboBox
     Friend WithEvents pnlBase As System.Windows.Forms.Panel
-    Friend WithEvents ctrlSndStatus As Rs232cControl.uLampControl
-    Friend WithEvents ctrlErrStatus As Rs232cControl.uLampControl
+    Friend WithEvents ctrlSndStatus As uLampControl
+    Friend WithEvents ctrlErrStatus As uLampControl
 End Class
 End Namespace

@@ -233,6 +233,18 @@ Public Class fWndSEt00
         ' Same requirement as OUT1: ClsTypeParam must already be set.
         mclsTypeParam.ValOut2 = txtOut2.Text
     End Sub
+    Private Sub mchkFunc_Opt_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim Acb As CheckBox = sender
+        ' The options are independent of each other. TabIndex is the option's position.
+        If Acb.Checked Then
+            Acb.BackColor = Color.Yellow
+            mtxtTypeOpt(Acb.TabIndex).Text = gstrTypeOpt(Acb.TabIndex)
+        Else
+            Acb.BackColor = Control.DefaultBackColor
+            mtxtTypeOpt(Acb.TabIndex).Text = ""
+        End If
+        mclsTypeParam(Acb.TabIndex) = mtxtTypeOpt(Acb.TabIndex).Text
+    End Sub
     Private Sub fWnd200SEt00_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = grpBase.Text
     End Sub
@@ -247,6 +259,63 @@ Public Class fWndSEt00
     End Sub
 
 #Region "リード・ライト・クリア処理"
+    ''' <summary>
+    ''' Back to the start state: nothing chosen, no read pending. The debug inputs txtVer and txtType
+    ''' are kept, because btnRead_Click reads them after this call.
+    ''' </summary>
+    Public Sub InitDisplay()
+        For Each chk As CheckBox In mchkFunc_Out1.Concat(mchkFunc_Out2).Concat(mchkFunc_Opt)
+            chk.Checked = False
+        Next
+        mclsTypeParam.ValSeries = ""
+        mclsTypeParam.ValOut1 = "0"
+        mclsTypeParam.ValOut2 = "0"
+        For i As Integer = 0 To mchkFunc_Opt.Length - 1
+            mclsTypeParam(i) = "0"
+        Next
+        mclsTypeParam.ValVer = ""
+        btnRead.Enabled = True
+        mblnTypeReadFlag = False
+    End Sub
+
+    ''' <summary>
+    ''' A type read (VER, then TTM) or a loaded file ends here. The model code is the series
+    ''' (gstrTypeSeries), then OUT1, OUT2 and the option letters; a "0" in a slot chooses nothing.
+    ''' Version "-99999" marks a failed read.
+    ''' </summary>
+    Private Sub mctrlMain_OnReadTypeComplete(ByVal strVersion As String, ByVal strType As String)
+        Dim strRest As String = strType
+        Dim intIdx As Integer
+        If strVersion = "-99999" Then
+            ExecCancel()
+            Return
+        End If
+        InitDisplay()
+        txtVer.Text = strVersion
+        mclsTypeParam.ValVer = strVersion
+        For Each strSeries As String In gstrTypeSeries
+            If strRest.StartsWith(strSeries) Then
+                mclsTypeParam.ValSeries = strSeries
+                Label3.Text = strSeries
+                strRest = strRest.Substring(strSeries.Length)
+            End If
+        Next
+        For i As Integer = 0 To strRest.Length - 1
+            Select Case i
+                Case 0
+                    intIdx = Array.IndexOf(gstrTypeOut1, strRest.Substring(i, 1))
+                    If intIdx >= 0 Then mchkFunc_Out1(intIdx).Checked = True
+                Case 1
+                    intIdx = Array.IndexOf(gstrTypeOut2, strRest.Substring(i, 1))
+                    If intIdx >= 0 Then mchkFunc_Out2(intIdx).Checked = True
+                Case Else
+                    intIdx = Array.IndexOf(gstrTypeOpt, strRest.Substring(i, 1))
+                    If intIdx >= 0 Then mchkFunc_Opt(intIdx).Checked = True
+            End Select
+        Next
+        mclsTypeParam.AnalizeTypeComplete()
+    End Sub
+
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         InitDisplay()
     End Sub
