@@ -97,10 +97,11 @@ Partial Public Class fWndProg
     ' <returns>パラメータ文字列配列</returns>
     '----------------------------------------------------------------------
     Public Function GetCommand() As String()
+        Dim GetCommandRet() As String    ' GetCommand(i) inside GetCommand would call it again, not index its result
         Dim lngLoop As Integer
         Dim lngIdxCtrl As Integer
 
-        ReDim GetCommand(GetCommandLength() - 1)
+        ReDim GetCommandRet(GetCommandLength() - 1)
 
         ' Assumes gstrCmdRunMode has as many entries as mctrlValue, and gstrCmdProg as many as
         ' mctrlValueProg. Otherwise later sections shift or overrun the array.
@@ -108,27 +109,28 @@ Partial Public Class fWndProg
 
         '運転モード
         For lngLoop = 0 To mctrlValue.Length - 1
-            GetCommand(lngLoop) = mMemo.gstrCmdRunMode(lngLoop)
+            GetCommandRet(lngLoop) = mMemo.gstrCmdRunMode(lngLoop)
         Next
         'プログラム設定
         For lngLoop = 0 To mctrlValueProg.Length - 1
-            GetCommand(lngIdxCtrl) = mMemo.gstrCmdProg(lngLoop)
+            GetCommandRet(lngIdxCtrl) = mMemo.gstrCmdProg(lngLoop)
             lngIdxCtrl += 1
         Next
         'パターン設定
         For lngLoop = 0 To mMemo.gstrCmdPattProg.Length - 1
-            GetCommand(lngIdxCtrl) = mMemo.gstrCmdPattProg(lngLoop)
+            GetCommandRet(lngIdxCtrl) = mMemo.gstrCmdPattProg(lngLoop)
             lngIdxCtrl += 1
         Next
         'ステップ設定
         For lngLoop = 0 To mMemo.gstrCmdStepProg.Length - 1
-            GetCommand(lngIdxCtrl) = mMemo.gstrCmdStepProg(lngLoop)
+            GetCommandRet(lngIdxCtrl) = mMemo.gstrCmdStepProg(lngLoop)
             lngIdxCtrl += 1
             ' Skips the seconds command, which is carried in the minutes item.
             If lngLoop = 1 Then
                 lngLoop += 1
             End If
         Next
+        Return GetCommandRet
     End Function
     '----------------------------------------------------------------------
     ' <overview>
@@ -137,53 +139,55 @@ Partial Public Class fWndProg
     ' <returns>パラメータ文字列配列</returns>
     '----------------------------------------------------------------------
     Public Function GetValue() As String()
+        Dim GetValueRet() As String    ' GetValue(i) inside GetValue would call it again, not index its result
         Dim lngLoop As Integer
         Dim lngIdxCtrl As Integer
         Dim intIdxMode As Integer 'モードコンボボックスの選択値
 
-        ReDim GetValue(GetCommandLength() - 1)
+        ReDim GetValueRet(GetCommandLength() - 1)
         '運転モード
         intIdxMode = mctrlValue(0).IsComboSelectedIndex
-        GetValue(0) = Format(mctrlValue(0).IsComboValue, "00000")
+        GetValueRet(0) = Format(mctrlValue(0).IsComboValue, "00000")
         lngIdxCtrl = 1
         ' Scaled to an integer by ValDP and written as five digits. For example, 25.5 with ValDP 1
         ' gives "00255".
-        GetValue(lngIdxCtrl) = Format(mctrlValue(1).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(1).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000")
         lngIdxCtrl += 1
         ' Two combo parts are joined into five characters. For example, 12 and 5 give "01205".
-        GetValue(lngIdxCtrl) = Format(mctrlValue(2).IsComboValue(0), "000") & Format(mctrlValue(2).IsComboValue(1), "00")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(2).IsComboValue(0), "000") & Format(mctrlValue(2).IsComboValue(1), "00")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = Format(mctrlValue(3).IsComboValue(0), "000") & Format(mctrlValue(3).IsComboValue(1), "00")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(3).IsComboValue(0), "000") & Format(mctrlValue(3).IsComboValue(1), "00")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = Format(mctrlValue(4).IsNumericValue, "00000")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(4).IsNumericValue, "00000")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = Format(mctrlValue(5).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(5).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = Format(mctrlValueProg(0).IsNumericValue, "00000")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValueProg(0).IsNumericValue, "00000")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = Format(mctrlValueProg(1).IsNumericValue, "00000")
+        GetValueRet(lngIdxCtrl) = Format(mctrlValueProg(1).IsNumericValue, "00000")
         lngIdxCtrl += 1
-        GetValue(lngIdxCtrl) = mctrlValueProg(2).IsComboValueAllString(0) & mctrlValueProg(2).IsComboValueAllString(1)
+        GetValueRet(lngIdxCtrl) = mctrlValueProg(2).IsComboValueAllString(0) & mctrlValueProg(2).IsComboValueAllString(1)
         ' Normalises the joined string to five digits. For example, "1" and "30" give "00130". A
         ' non-numeric join throws here.
-        GetValue(lngIdxCtrl) = Format(CInt(GetValue(lngIdxCtrl)), "00000")
+        GetValueRet(lngIdxCtrl) = Format(CInt(GetValueRet(lngIdxCtrl)), "00000")
         lngIdxCtrl += 1
 
         ' Pattern and step slots carry no value here. They only keep positions aligned with
         ' GetCommand.
         For lngLoop = 0 To mMemo.gstrCmdPattProg.Length - 1
-            GetValue(lngIdxCtrl) = String.Empty
+            GetValueRet(lngIdxCtrl) = String.Empty
             lngIdxCtrl += 1
         Next
         'ステップ設定
         For lngLoop = 0 To mMemo.gstrCmdStepProg.Length - 1
-            GetValue(lngIdxCtrl) = String.Empty
+            GetValueRet(lngIdxCtrl) = String.Empty
             lngIdxCtrl += 1
             If lngLoop = 1 Then
                 lngLoop += 1
             End If
         Next
 
+        Return GetValueRet
     End Function
     '----------------------------------------------------------------------
     ' <overview>

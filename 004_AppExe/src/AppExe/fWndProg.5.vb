@@ -423,12 +423,15 @@ Partial Public Class fWndProg
                 value = CDec(strValueTmp)
 
                 If value < mProgramSetting.decSLL Then
-                    dgdStep.Rows(e.RowIndex).Cells(0).Value = AdjustDecimal(mProgramSetting.decSLL.ToString(), mProgramSetting.intDP)
+                    strValueTmp = AdjustDecimal(mProgramSetting.decSLL.ToString(), mProgramSetting.intDP)
                 ElseIf value > mProgramSetting.decSLH Then
-                    dgdStep.Rows(e.RowIndex).Cells(0).Value = AdjustDecimal(mProgramSetting.decSLH.ToString(), mProgramSetting.intDP)
+                    strValueTmp = AdjustDecimal(mProgramSetting.decSLH.ToString(), mProgramSetting.intDP)
                 Else
-                    dgdStep.Rows(e.RowIndex).Cells(0).Value = value.ToString
+                    strValueTmp = value.ToString
                 End If
+                ' Only a change is written back: Mono raises CellValueChanged on every assignment
+                ' (.NET only on a change), which would re-enter this handler without end.
+                If Not strValueTmp.Equals(dgdStep.Rows(e.RowIndex).Cells(0).Value) Then dgdStep.Rows(e.RowIndex).Cells(0).Value = strValueTmp
 
             End If
 
