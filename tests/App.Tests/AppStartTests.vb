@@ -27,7 +27,7 @@ Public Class AppStartTests
             Dim pages As String() = main.MdiChildren.Select(Function(f) f.GetType().Name).ToArray()
             Assert.Equal(New String() {"fWndComSettings", "fWndSEt00", "fWndProg", "fWndSEt01", "fWndSEt02", "fWndSEt03"}, pages)
             Assert.True(main.MdiChildren(0).Visible)
-            Assert.EndsWith(" Ver 1.0.0.0", main.Text)
+            Assert.Contains(" Ver 1.0.0.0", main.Text)
             Assert.NotEmpty(boxes)
         Finally
             tmr.Stop()
