@@ -511,21 +511,6 @@ Partial Public Class fWndTrend
         Return True
     End Function
 
-    Private Const SRCCOPY As Integer = &HCC0020
-
-    <DllImport("gdi32.dll", EntryPoint:="BitBlt", SetLastError:=True, CharSet:=CharSet.Auto)> _
-    Private Shared Function BitBlt( _
-     ByVal hdcDest As IntPtr, _
-     ByVal nXDest As Integer, _
-     ByVal nYDest As Integer, _
-     ByVal nWidth As Integer, _
-     ByVal nHeight As Integer, _
-     ByVal hdcSrc As IntPtr, _
-     ByVal nXSrc As Integer, _
-     ByVal nYSrc As Integer, _
-     ByVal dwRop As Integer) As Boolean
-    End Function
-
     Private Sub mGetPrintImage()
 
         ' Pending paint messages are handled first so the copy shows the current screen.

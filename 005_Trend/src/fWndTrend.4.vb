@@ -259,7 +259,7 @@ Partial Public Class fWndTrend
         ' draw, does not overwrite the user's view. Only the reset, continue and refresh moves
         ' clear it.
         Select Case intGraphType
-            Case GRAPH_MOVE.ResetGraph
+            Case GRAPH_TYPE_IDX.UNDO
                 'リセットする場合、グラフの時間範囲をデフォルト値にリセットし、グラフを更新
                 Me.cboHour.SelectedIndex = 0
                 Me.cboMin.SelectedIndex = 0
@@ -281,7 +281,7 @@ Partial Public Class fWndTrend
 
                 ' 調整軸之間距
                 Me.mAdjustChart()
-            Case GRAPH_MOVE.ZoomIn, GRAPH_MOVE.ZoomOut
+            Case GRAPH_TYPE_IDX.ZOOMIN, GRAPH_TYPE_IDX.ZOOMOUT
                 ' Both bounds scale toward zero, not toward the centre: 10 to 20 at rate 0.5
                 ' becomes 5 to 10. The new range is kept only when Max > Min and the span is at
                 ' least 0.001.
@@ -330,7 +330,7 @@ Partial Public Class fWndTrend
         If gTrendInfo.intDataIndex < 0 Then Exit Sub
 
         Select Case intGraphType
-            Case GRAPH_MOVE.ResetTime
+            Case GRAPH_TYPE_IDX.RESETTIME
                 'リセットする場合、グラフの時間範囲をデフォルト値にリセットし、グラフを更新
                 Me.cboHour.SelectedIndex = 0
                 Me.cboMin.SelectedIndex = 0
@@ -338,12 +338,12 @@ Partial Public Class fWndTrend
                 mblnGraphRateFlag = False
                 mdteGraphStartTime = Nothing
                 SetTimeAxis()
-            Case GRAPH_MOVE.Continue, GRAPH_MOVE.Refresh
+            Case GRAPH_TYPE_IDX.STARTTIME, GRAPH_TYPE_IDX.INTERVAL
                 '連続表示の場合、時間範囲はこれからもずっと増えるので、最大時間範囲を表示するが
                 'データは参照したデータで更新する。
                 mblnGraphRateFlag = False
                 SetTimeAxis()
-            Case GRAPH_MOVE.ZoomIn, GRAPH_MOVE.ZoomOut
+            Case GRAPH_TYPE_IDX.ZOOMIN, GRAPH_TYPE_IDX.ZOOMOUT
                 'X軸の表示範囲の最大値からX軸の表示が広がる
                 'というより、X軸の最大値は時間中心でありのままの状態。
                 Min = ChartAI.ChartArea.AxisX.Max - (ChartAI.ChartArea.AxisX.Max - ChartAI.ChartArea.AxisX.Min) * mGraphRate(intGraphType)
@@ -354,7 +354,7 @@ Partial Public Class fWndTrend
                     ChartAI.ChartArea.AxisX.Min = Min
                     ChartDO.ChartArea.AxisX.Min = Min
                 End If
-            Case GRAPH_MOVE.Left, GRAPH_MOVE.Right, GRAPH_MOVE.Up, GRAPH_MOVE.Down
+            Case GRAPH_TYPE_IDX.RIGHT1 To GRAPH_TYPE_IDX.LEFT3
                 'X軸の表示範囲は変わらないけど、移動はX軸の最小値から移動となる
                 'C1Chartの最大値はプログラムでは増やすことが出来ないので、最大液体積を表示できるY軸の移動
                 '最大値を時間の中心にするデータおかしくなりやすいと思って、できれば最小と最大値を基準に移動する
@@ -366,7 +366,7 @@ Partial Public Class fWndTrend
                     ChartAI.ChartArea.AxisX.SetMinMax(Min, Max)
                     ChartDO.ChartArea.AxisX.SetMinMax(Min, Max)
                 End If
-            Case GRAPH_MOVE.OverRain
+            Case GRAPH_TYPE_IDX.OVERRAIN
                 'X軸の最大値はX軸の最小値から時間の増加にしたがって増やされ、
                 'X軸の表示範囲は指定されたものになる
                 'X軸の最小値は自動的にX軸の表示範囲分ずれる

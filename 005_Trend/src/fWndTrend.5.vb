@@ -352,7 +352,7 @@ Partial Public Class fWndTrend
 
     Private Sub cboXInterval_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboXInterval.SelectedIndexChanged
         mTrendMemo.gTrendSetting.intXRangeIdx = cboXInterval.SelectedIndex
-        mChangeGraph(AI_YAXIS_MAJORNUM)
+        mChangeGraph(GRAPH_TYPE_IDX.INTERVAL)
     End Sub
 
     Private Sub dteDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dteDate.ValueChanged
@@ -385,7 +385,7 @@ Partial Public Class fWndTrend
             ' start time was actually set.
             If mdteGraphStartTime <> System.DateTime.MinValue Then
                 mdteGraphStartTime = Nothing
-                mChangeGraph(AI_YAXIS_MAJORNUM)
+                mChangeGraph(GRAPH_TYPE_IDX.INTERVAL)
             End If
         End If
 

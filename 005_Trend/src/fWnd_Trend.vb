@@ -28,6 +28,8 @@ Partial Public Class fWndTrend
         LEFT3 = 8   '1ページ移動（左）
         STARTTIME = 9    '縮小率
         INTERVAL = 10   '時間メモリ
+        RESETTIME = 11  ' time axis only (mChangeGraph); no button passes it
+        OVERRAIN = 12   ' window from the first sample (mChangeGraph); no button passes it
     End Enum
 
 #End Region
