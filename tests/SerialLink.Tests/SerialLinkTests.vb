@@ -1,5 +1,6 @@
 Imports System.Diagnostics
 Imports System.IO
+Imports System.Linq
 Imports SystemDef.SystemDefWrap
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -10,8 +11,12 @@ Imports SystemDef.SystemDefWrap
 Public Class SerialLinkTests
     Implements IDisposable
 
+    Private Const ANY As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
     Private mobjInstrument As Process
     Private ReadOnly mfrmHost As New Form
+    Private mfrmMain As Form
+    Private ReadOnly mtmrBoxes As New Timer With {.Interval = 100}
+    Private ReadOnly mstrBoxes As New List(Of String)
 
     ' Starts the stand-in with COM<intPort> in the working folder and waits for the link.
     Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
@@ -63,6 +68,49 @@ Public Class SerialLinkTests
         Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
         ctrl.ComSettings = Settings(intPort, 1, 1)
         Return ctrl
+    End Function
+
+    ' Starts the stand-in on COM1 (the port of a new settings file) and the program the way
+    ' My.MyApplication does, and waits for its start-up read. Message boxes are answered as they come.
+    Private Function StartApp(ByVal strArgs As String) As Form
+        StartInstrument(1, strArgs)
+        Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
+        Dim app As Object = Activator.CreateInstance(appType, True)
+        appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
+        mfrmMain = DirectCast(appType.GetProperty("MainForm", ANY).GetValue(app), Form)
+        AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
+        mtmrBoxes.Start()
+        Dim blnRead As Boolean
+        AddHandler DirectCast(Member(mfrmMain, "ctrlMain"), MainControl.uMainControl).OnReadMakerSettingComplete, Sub(c, d) blnRead = True
+        mfrmMain.Show()
+        Assert.True(WaitFor(Function() blnRead, 10000), "no maker settings read at start")
+        Return mfrmMain
+    End Function
+
+    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each frmBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+            mstrBoxes.Add(frmBox.Text)
+            frmBox.Close()
+        Next
+    End Sub
+
+    Private Shared Sub Click(ByVal page As Form, ByVal strButton As String)
+        DirectCast(Member(page, strButton), Button).PerformClick()
+    End Sub
+
+    ' Clicks a button of the page and gives what the label then shows.
+    Private Shared Function ClickAndRead(ByVal page As Form, ByVal strButton As String, ByVal strLabel As String) As String
+        Dim lbl As Label = Member(page, strLabel)
+        Click(page, strButton)
+        WaitFor(Function() lbl.Text <> "", 5000)
+        Return lbl.Text
+    End Function
+
+    ' A form's control (WithEvents fields are properties) or private field.
+    Private Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
+        Dim prop As Reflection.PropertyInfo = obj.GetType().GetProperty(strName, ANY)
+        If prop IsNot Nothing Then Return prop.GetValue(obj)
+        Return obj.GetType().GetField(strName, ANY).GetValue(obj)
     End Function
 
     ' WinForms timers need a message loop: pump it while waiting.
@@ -147,7 +195,51 @@ Public Class SerialLinkTests
         Assert.False(blnAnswered)
     End Sub
 
+    <Theory>
+    <InlineData("00006", True)>
+    <InlineData("00002", False)>
+    Public Sub StartShowsSEt03AndTS1OnlyForOutputFunction6(ByVal strO2F As String, ByVal blnShown As Boolean)
+        Dim main As Form = StartApp("--set O2F=" & strO2F & " --set O6F=00001 --set O7F=00001")
+        Assert.Equal(blnShown, DirectCast(Member(main, "mrdoFunc"), RadioButton())(5).Visible)
+        Dim grid As DataGridView = Member(main.MdiChildren(2), "dgdStep")
+        Assert.Equal(blnShown, grid.Columns(3).Visible)
+        Assert.False(grid.Columns(4).Visible) ' TS2 needs a 7
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionTestShowsTheReplyAndLightsTheSendLamp()
+        Dim page As Form = StartApp("").MdiChildren(0)
+        Assert.StartsWith("[STX]01[ACK]PV1", ClickAndRead(page, "btnSndCmd", "lblRcvData"))
+        Assert.Equal(cSystemDef.LAMP_STATUS.LAMP_ON, Member(Member(page, "ctrlSndStatus"), "LampStatus"))
+    End Sub
+
+    <Fact>
+    Public Sub AppliedOtherAddressMakesTheConnectionTestTimeOut()
+        Dim page As Form = StartApp("").MdiChildren(0)
+        DirectCast(Member(page, "nudAddress"), NumericUpDown).Value = 2
+        DirectCast(Member(page, "nudTimeOut"), NumericUpDown).Value = 400
+        DirectCast(Member(page, "nudRetryCount"), NumericUpDown).Value = 0
+        Click(page, "btnApply")
+        Assert.Equal(2, DirectCast(Member(mfrmMain, "ctrlMain"), MainControl.uMainControl).ComSettings.intAddr)
+        Assert.Equal("02RPV1", DirectCast(Member(page, "txtSndCmd"), TextBox).Text)
+        Click(page, "btnSndCmd")
+        Dim lamp As Object = Member(page, "ctrlErrStatus")
+        Assert.True(WaitFor(Function() Member(lamp, "LampStatus") = cSystemDef.LAMP_STATUS.LAMP_BLINK, 5000), "no time-out lamp")
+        Assert.Equal("", DirectCast(Member(page, "lblRcvData"), Label).Text)
+        Assert.Contains("Communication error", mstrBoxes) ' the program's time-out message
+    End Sub
+
+    <Fact>
+    Public Sub VersionReadShowsTheInstrumentsVersion()
+        Assert.Equal("V2.34", ClickAndRead(StartApp("--set VER=V2.34").MdiChildren(0), "btnVer", "lblVer"))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrBoxes.Stop()
+        If mfrmMain IsNot Nothing Then
+            DirectCast(Member(mfrmMain, "ctrlMain"), MainControl.uMainControl).CtrlEnabled = False
+            mfrmMain.Dispose()
+        End If
         For Each ctrl As Control In mfrmHost.Controls
             If TypeOf ctrl Is Rs232cControl.uRs232cControl Then DirectCast(ctrl, Rs232cControl.uRs232cControl).CtrlEnabled = False
             If TypeOf ctrl Is MainControl.uMainControl Then DirectCast(ctrl, MainControl.uMainControl).CtrlEnabled = False
