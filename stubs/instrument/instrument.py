@@ -145,7 +145,8 @@ class Instrument:
             return ("A", "") if rest == KEY else ("N", "2")
         if len(rest) != 5 or num(rest) is None or "+" in rest or " " in rest:
             return "N", "2"
-        if c in TEMPS and not (num(self.par["SLL"]) <= num(rest) <= num(self.par["SLH"])):
+        low = num(self.par["SLL"]) - (c == "SSV")  # a step's SLL-1 is its "-" (no temperature)
+        if c in TEMPS and not (low <= num(rest) <= num(self.par["SLH"])):
             return "N", "2"
         if c in (" AT", "AT1", "AT2", "AT3"):
             if num(rest) not in (0, 1):
