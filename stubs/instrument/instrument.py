@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-"""Stand-in for the temperature controller (the instrument) on the RS-232C line.
+"""Stand-in for the instrument (the process controller the program sets up) on the RS-232C line.
 
 It opens a pseudo-terminal pair and makes COM<n> in a working folder a symlink to the
 program's end (Mono opens "COM" & n as a path relative to the working folder), then answers
