@@ -169,3 +169,13 @@ namespace Il2CppGB.NetworkedInput
         public void DisconnectController() => Il2CppCoreNet.Round.Log($"{transform.parent.name}: controller released");
     }
 }
+
+namespace Il2CppGB.UI
+{
+    // The game's menu-entry components that the mod strips from its copies (it matches them by name).
+    public class LocalizeStringEvent : MonoBehaviour { }
+    public class DisabledIfPlatform : MonoBehaviour { }
+    public class MainUserInteractOnly : MonoBehaviour { }
+    public class ButtonNavHandler : MonoBehaviour { }
+    public class UIButtonSFX : MonoBehaviour { }
+}

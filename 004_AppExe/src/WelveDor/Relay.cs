@@ -75,6 +75,9 @@ namespace WelveDor
             SteamNet.SessionRequested -= AcceptAnyone;
             SteamNet.SessionRequested -= AcceptHost;
 
+            if (hosting)
+                foreach (ulong id in FriendIds())
+                    try { SteamNet.SendReliable(id, new byte[] { Bye }, 1); } catch { }
             lock (peersLock)
             {
                 foreach (KeyValuePair<ulong, UdpClient> p in peers)
