@@ -76,6 +76,8 @@ static class Program
         LobbyManager.Instance = new LobbyManager();
         Frame();
         LoadMenu();
+        // The game starts up for half a second before the player can do anything.
+        for (int i = 0; i < 30; i++) Frame();
         Console.WriteLine(Help);
 
         var lines = new BlockingCollection<string>();
