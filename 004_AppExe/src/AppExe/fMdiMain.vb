@@ -335,9 +335,9 @@ Public Class fMdiMain
 
         Me.Text = "WelveDor" & gstrVersion
         gstrHelpFile = gstrHelpFileTif
+        ctrlMain.OsLanguage = gintOsLanguage    ' before the pages, whose set-up may already report a port error
         InitDisplay()
         mrdoFunc(0).PerformClick()
-        ctrlMain.OsLanguage = gintOsLanguage
         ' The command list is taken only after the program page is initialised, because it
         ' includes the program page's commands.
         ctrlMain.SendCommand = IsSendCommand()
