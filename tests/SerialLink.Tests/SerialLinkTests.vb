@@ -216,6 +216,7 @@ Public Class SerialLinkTests
     <Fact>
     Public Sub AppliedOtherAddressMakesTheConnectionTestTimeOut()
         Dim page As Form = StartApp("").MdiChildren(0)
+        Assert.Contains("COM1", DirectCast(Member(page, "cboPort"), ComboBox).Items.Cast(Of String)()) ' the stand-in's port
         DirectCast(Member(page, "nudAddress"), NumericUpDown).Value = 2
         DirectCast(Member(page, "nudTimeOut"), NumericUpDown).Value = 400
         DirectCast(Member(page, "nudRetryCount"), NumericUpDown).Value = 0
