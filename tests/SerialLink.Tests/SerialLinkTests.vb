@@ -42,7 +42,7 @@ Public Class SerialLinkTests
         Return udt
     End Function
 
-    ' Shows the control on a form (replies come back through BeginInvoke) and opens its port.
+    ' Shows the control on a form: replies come back to it through BeginInvoke.
     Private Function Host(Of T As Control)(ByVal ctrl As T) As T
         mfrmHost.Controls.Add(ctrl)
         mfrmHost.Show()
