@@ -146,6 +146,16 @@ Public Class fDlgSet
         End Using
     End Sub
 
+    ''' <summary>Writes a channel's item, address and colour. A new item or address asks the caller to
+    ''' clear the graph; a channel newly given an item is shown (checked).</summary>
+    Private Shared Sub SetChannel(ByRef udtSet As TREND_GRAPH, ByVal cboItem As ComboBox, ByVal nudAdr As NumericUpDown, ByVal btnColor As Button)
+        If udtSet.intSelIdx <> cboItem.SelectedIndex Or udtSet.intAdr <> CInt(nudAdr.Value) Then gTrendInfo.blnClearGraph = True
+        If udtSet.intSelIdx = 0 And cboItem.SelectedIndex > 0 Then udtSet.blnCheck = True
+        udtSet.intSelIdx = cboItem.SelectedIndex
+        udtSet.intAdr = CInt(nudAdr.Value)
+        udtSet.objColor = btnColor.BackColor
+    End Sub
+
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim intLang As Integer = CInt(gTransToTrend.intOsLanguage)
         If nudLeftMin.Value > nudLeftMax.Value Or nudRightMin.Value > nudRightMax.Value Then
@@ -155,26 +165,16 @@ Public Class fDlgSet
 
         With gTrendSetting
             For i = 0 To TREND_MAX_AIIDX
+                SetChannel(.AISet(i), mcboAIItem(i), mnudAIAdr(i), mbtnAIColor(i))
                 With .AISet(i)
-                    If .intSelIdx <> mcboAIItem(i).SelectedIndex Or .intAdr <> CInt(mnudAIAdr(i).Value) Then gTrendInfo.blnClearGraph = True
-                    If .intSelIdx = 0 And mcboAIItem(i).SelectedIndex > 0 Then .blnCheck = True
-                    .intSelIdx = mcboAIItem(i).SelectedIndex
-                    .intAdr = CInt(mnudAIAdr(i).Value)
                     .intYAxis = If(mcboAIAxis(i).SelectedIndex = 1, YAXIS.AXISRIGHT, YAXIS.AXISLEFT)
-                    .objColor = mbtnAIColor(i).BackColor
                     .intType = gGetAIDataType(.intSelIdx)
                     .strTitle = gstrAIName(intLang, .intSelIdx)
                 End With
             Next
             For i = 0 To TREND_MAX_DOIDX
-                With .DOSet(i)
-                    If .intSelIdx <> mcboDOItem(i).SelectedIndex Or .intAdr <> CInt(mnudDOAdr(i).Value) Then gTrendInfo.blnClearGraph = True
-                    If .intSelIdx = 0 And mcboDOItem(i).SelectedIndex > 0 Then .blnCheck = True
-                    .intSelIdx = mcboDOItem(i).SelectedIndex
-                    .intAdr = CInt(mnudDOAdr(i).Value)
-                    .objColor = mbtnDOColor(i).BackColor
-                    .strTitle = mtxtDOTitle(i).Text
-                End With
+                SetChannel(.DOSet(i), mcboDOItem(i), mnudDOAdr(i), mbtnDOColor(i))
+                .DOSet(i).strTitle = mtxtDOTitle(i).Text
             Next
             .intCircle = CInt(nudCircle.Value)
             .intMonitorAdr = CInt(nudMonitorAdr.Value)
