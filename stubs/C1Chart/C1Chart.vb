@@ -169,9 +169,11 @@ Namespace C1.Win.C1Chart
             Dim xs = sr.X.Data, ys = sr.Y.Data
             Dim n = Math.Min(xs.Length, ys.Length)
             If n = 0 Then Return
-            Dim e As New DrawDataSeriesEventArgs(g, s, New Pen(sr.LineStyle.Color, Math.Max(1, sr.LineStyle.Thickness)))
+            Dim penDefault As New Pen(sr.LineStyle.Color, Math.Max(1, sr.LineStyle.Thickness))
+            Dim e As New DrawDataSeriesEventArgs(g, s, penDefault)
             RaiseEvent DrawDataSeries(Me, e)
-            Dim pen = e.Pen
+            Dim pen = If(e.Pen, penDefault)
+            If pen IsNot penDefault Then penDefault.Dispose()
             Dim x0 = ax.Min, x1 = ax.Max
             Dim pts As New List(Of PointF)
             For i = 0 To n - 1
