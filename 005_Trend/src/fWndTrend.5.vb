@@ -602,6 +602,7 @@ Partial Public Class fWndTrend
                 ' The end time is stamped after monitoring stops, truncated to whole seconds.
                 mTrendMemo.gTrendInfo.dteTrendEnd = CDate(Format(Now, "yyyy/MM/dd HH:mm:ss"))
                 Me.SetFormControlEnableParam(True)
+                Me.ControlBox = True
                 ' The timer stops first, then one last draw picks up the final samples.
                 tmrDraw.Enabled = False
                 mRealTimeDrawGraph()
@@ -622,6 +623,66 @@ Partial Public Class fWndTrend
     End Property
 
 #Region " ControlMain Event "
+    ''' <summary>
+    ''' Raised by uMainControl when its start-up reads (type and decimal point of each slot) are
+    ''' done, or with Nothing when they failed. On success the run starts: a fresh buffer stamped
+    ''' now, each channel's type and decimal point, a cleared chart that follows the data, the Stop
+    ''' caption, the controls unlocked (Open, Read and End stay locked), the measuring thread (and
+    ''' the auto-save thread) and the drawing timer. On failure the window is unlocked and the user
+    ''' told.
+    ''' </summary>
+    Private Sub mctrlMain_OnGetTrendInfo(ByVal udtTrendInfo() As SystemDef.SystemDefWrap.cSystemDef.TrendInfo) Handles mctrlMain.OnGetTrendInfo
+        ControlEnabled = True
+        If udtTrendInfo Is Nothing Then
+            Me.ControlBox = True
+            Me.SetFormControlEnableParam(True)
+            If mTrendMemo.gTransToTrend.intOsLanguage <> OS_LANGUAGE.OS_LANG_JPN Then
+                MessageBox.Show("Trend monitor could not start.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                MessageBox.Show("トレンドモニターを開始できませんでした。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            Exit Sub
+        End If
+
+        mTrendMemo.InitilizeData()
+        mTrendMemo.gTrendInfo.dteTrendStart = CDate(Format(Now, "yyyy/MM/dd HH:mm:ss"))
+        blnSaveFile = False
+        ' Slots 0 to 15 are the AI channels and 16 to 22 the DO channels (mGetTrendSendParameter).
+        For i As Integer = 0 To Math.Min(udtTrendInfo.Length, 23) - 1
+            If i < 16 Then
+                mTrendMemo.gTrendInfo.AIData(i).strType = udtTrendInfo(i).strType
+                mTrendMemo.gTrendInfo.AIData(i).intchValDP = udtTrendInfo(i).intValDP
+            Else
+                mTrendMemo.gTrendInfo.DOData(i - 16).strType = udtTrendInfo(i).strType
+                mTrendMemo.gTrendInfo.DOData(i - 16).intchValDP = udtTrendInfo(i).intValDP
+            End If
+        Next
+        mTrendMemo.SetParamDPValue()
+        mClearChartGraph()
+        mblnGraphRateFlag = False
+        SetTimeAxisTitle()
+
+        mTrendMemo.gTrendInfo.blnTrend = True
+        mnuMonitorTest.Text = "停止"
+        If mTrendMemo.gTransToTrend.intOsLanguage <> OS_LANGUAGE.OS_LANG_JPN Then mnuMonitorTest.Text = "Stop"
+        btnTest.Text = mnuMonitorTest.Text
+
+        mTMeasureClass = New mThreadMeasure
+        mTMeasureClass.CtrlMain = mctrlMain
+        mTMeasure = New Thread(AddressOf mTMeasureClass.tMeasure)
+        mTMeasure.IsBackground = True
+        mTMeasure.Start()
+        If mTrendMemo.gTransToTrend.blnTrendAutoSave Then
+            mTDataSaveClass = New mThreadDataSave
+            mTDataSave = New Thread(AddressOf mTDataSaveClass.ThreadMethod)
+            mTDataSave.IsBackground = True
+            mTDataSave.Start()
+        End If
+        ' Below 1000 ms the first tick sets the period (tmrDraw_Tick).
+        tmrDraw.Interval = 100
+        tmrDraw.Enabled = True
+    End Sub
+
     Private Sub mctrlMain_OnTrendStpStatusChanged(ByVal intAddr As Integer, ByVal strData As String) Handles mctrlMain.OnTrendStpStatusChanged
         ' Empty or non-numeric status strings are ignored, so the stored step number keeps its
         ' last value.
