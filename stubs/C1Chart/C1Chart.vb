@@ -80,6 +80,7 @@ Namespace C1.Win.C1Chart
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             Dim gr = e.Graphics, a = ChartArea, p = PlotRect(), fh = Font.Height
+            a.AxisX.TakeRange() : a.AxisY.TakeRange() : a.AxisY2.TakeRange()
             gr.Clear(BackColor)
             Using br As New SolidBrush(a.PlotArea.BackColor)
                 gr.FillRectangle(br, p)
@@ -106,7 +107,7 @@ Namespace C1.Win.C1Chart
                 gr.DrawLine(pen, x, p.Top, x, p.Bottom)
                 For Each vl In ax.ValueLabels
                     Dim v = Convert.ToDouble(vl.Value)
-                    If v < ax.Min OrElse v > ax.Max Then Continue For
+                    If v < ax.PaintMin OrElse v > ax.PaintMax Then Continue For
                     Dim y = ax.ToPixel(v, p.Bottom, p.Top)
                     Dim w = vl.Rectangle.Width
                     gr.DrawString(vl.Text, Font, br, If(left, x - w - 1, x + 2), y - Font.Height / 2.0F)
@@ -133,7 +134,7 @@ Namespace C1.Win.C1Chart
             Dim fmt = If(ax.AnnoFormatString <> "", ax.AnnoFormatString, "H:mm:ss")
             Using pen As New Pen(ax.ForeColor, Math.Max(1, ax.Thickness)), br As New SolidBrush(ax.ForeColor)
                 gr.DrawLine(pen, p.Left, p.Bottom, p.Right, p.Bottom)
-                Dim mn = ax.Min, mx = ax.Max
+                Dim mn = ax.PaintMin, mx = ax.PaintMax
                 If mx > mn AndAlso mx - mn < 3650 Then
                     Dim lw = TextRenderer.MeasureText(fmt & "00", Font).Width
                     Dim perPx = (mx - mn) * 86400 / p.Width
@@ -174,7 +175,7 @@ Namespace C1.Win.C1Chart
             RaiseEvent DrawDataSeries(Me, e)
             Dim pen = If(e.Pen, penDefault)
             If pen IsNot penDefault Then penDefault.Dispose()
-            Dim x0 = ax.Min, x1 = ax.Max
+            Dim x0 = ax.PaintMin, x1 = ax.PaintMax
             Dim pts As New List(Of PointF)
             For i = 0 To n - 1
                 Dim hole = cd.IsHole(ys(i))

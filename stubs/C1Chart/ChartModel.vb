@@ -332,11 +332,16 @@ Namespace C1.Win.C1Chart
             lo = mMin : hi = mMax
         End Sub
 
-        ''' <summary>Maps a value to a pixel along [p0, p1] (p1 may be below p0); a zero-width range maps to p0.</summary>
+        ''' <summary>The range used for painting, taken once per paint (auto ranges scan the data).</summary>
+        Friend PaintMin, PaintMax As Double
+        Friend Sub TakeRange()
+            PaintMin = Min : PaintMax = Max
+        End Sub
+
+        ''' <summary>Maps a value to a pixel along [p0, p1] (p1 may be below p0) by the paint range; a zero-width range maps to p0.</summary>
         Friend Function ToPixel(v As Double, p0 As Single, p1 As Single) As Single
-            Dim a = Min, b = Max
-            If b = a Then Return p0
-            Dim p = p0 + (v - a) / (b - a) * (p1 - p0)
+            If PaintMax = PaintMin Then Return p0
+            Dim p = p0 + (v - PaintMin) / (PaintMax - PaintMin) * (p1 - p0)
             Return CSng(Math.Max(-100000.0, Math.Min(100000.0, p)))
         End Function
     End Class
