@@ -256,7 +256,7 @@ Partial Public Class fWndTrend
         'C1Chartの拡大縮小はY軸を基準にしている
         mblnGraphRateFlag = True
         ' The flag is set before any axis change, so SetTimeAxis, which also runs after each data
-        ' draw, does not overwrite the user's view. Only the reset, continue and refresh moves
+        ' draw, does not overwrite the user's view. Only undo, the start time and the range change
         ' clear it.
         Select Case intGraphType
             Case GRAPH_TYPE_IDX.UNDO
