@@ -13,7 +13,7 @@ Namespace C1.Win.C1Chart
         Implements ISupportInitialize
 
         Private mRepaint As Boolean = True
-        Private mDrag As Action, mDragPt As Point, mDragPlot As RectangleF
+        Private mDrag As Action, mDragScale As Boolean, mDragPt As Point, mDragPlot As RectangleF
         Private mDragFrom(2, 1) As Double   ' X, Y, Y2 × min, max at the press
 
         Public ReadOnly Property ChartGroups As New ChartGroupsCollection
@@ -233,7 +233,6 @@ Namespace C1.Win.C1Chart
             End If
             MyBase.OnMouseDown(e)
         End Sub
-        Private mDragScale As Boolean
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             If mDrag IsNot Nothing Then DragTo(e.Location)
@@ -256,7 +255,7 @@ Namespace C1.Win.C1Chart
                 Dim mn = mDragFrom(i, 0), mx = mDragFrom(i, 1), span = mx - mn
                 Dim d = If(i = 0, dx / p.Width, -dy / p.Height)   ' fraction of the plot, right/up positive
                 If mDragScale Then
-                    ' right/up zooms in: half the range per plot width dragged; centred on the press point
+                    ' right/up zooms in: to a quarter of the range per plot size dragged, around the press point
                     Dim f = Math.Pow(2, -2 * d)
                     Dim c = If(i = 0, mn + (mDragPt.X - p.Left) / p.Width * span, mn + (p.Bottom - mDragPt.Y) / p.Height * span)
                     If span * f > 0 Then axes(i).SetMinMax(c - (c - mn) * f, c + (mx - c) * f)
