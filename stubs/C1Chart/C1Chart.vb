@@ -13,7 +13,7 @@ Namespace C1.Win.C1Chart
         Implements ISupportInitialize
 
         Private mRepaint As Boolean = True
-        Private mDrag As Action, mDragPt As Point, mDragPlot As RectangleF
+        Private mDrag As Action, mDragScale As Boolean, mDragPt As Point, mDragPlot As RectangleF
         Private mDragFrom(2, 1) As Double   ' X, Y, Y2 × min, max at the press
 
         Public ReadOnly Property ChartGroups As New ChartGroupsCollection
@@ -80,6 +80,7 @@ Namespace C1.Win.C1Chart
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             Dim gr = e.Graphics, a = ChartArea, p = PlotRect(), fh = Font.Height
+            a.AxisX.TakeRange() : a.AxisY.TakeRange() : a.AxisY2.TakeRange()
             gr.Clear(BackColor)
             Using br As New SolidBrush(a.PlotArea.BackColor)
                 gr.FillRectangle(br, p)
@@ -106,7 +107,7 @@ Namespace C1.Win.C1Chart
                 gr.DrawLine(pen, x, p.Top, x, p.Bottom)
                 For Each vl In ax.ValueLabels
                     Dim v = Convert.ToDouble(vl.Value)
-                    If v < ax.Min OrElse v > ax.Max Then Continue For
+                    If v < ax.PaintMin OrElse v > ax.PaintMax Then Continue For
                     Dim y = ax.ToPixel(v, p.Bottom, p.Top)
                     Dim w = vl.Rectangle.Width
                     gr.DrawString(vl.Text, Font, br, If(left, x - w - 1, x + 2), y - Font.Height / 2.0F)
@@ -133,7 +134,7 @@ Namespace C1.Win.C1Chart
             Dim fmt = If(ax.AnnoFormatString <> "", ax.AnnoFormatString, "H:mm:ss")
             Using pen As New Pen(ax.ForeColor, Math.Max(1, ax.Thickness)), br As New SolidBrush(ax.ForeColor)
                 gr.DrawLine(pen, p.Left, p.Bottom, p.Right, p.Bottom)
-                Dim mn = ax.Min, mx = ax.Max
+                Dim mn = ax.PaintMin, mx = ax.PaintMax
                 If mx > mn AndAlso mx - mn < 3650 Then
                     Dim lw = TextRenderer.MeasureText(fmt & "00", Font).Width
                     Dim perPx = (mx - mn) * 86400 / p.Width
@@ -169,10 +170,12 @@ Namespace C1.Win.C1Chart
             Dim xs = sr.X.Data, ys = sr.Y.Data
             Dim n = Math.Min(xs.Length, ys.Length)
             If n = 0 Then Return
-            Dim e As New DrawDataSeriesEventArgs(g, s, New Pen(sr.LineStyle.Color, Math.Max(1, sr.LineStyle.Thickness)))
+            Dim penDefault As New Pen(sr.LineStyle.Color, Math.Max(1, sr.LineStyle.Thickness))
+            Dim e As New DrawDataSeriesEventArgs(g, s, penDefault)
             RaiseEvent DrawDataSeries(Me, e)
-            Dim pen = e.Pen
-            Dim x0 = ax.Min, x1 = ax.Max
+            Dim pen = If(e.Pen, penDefault)
+            If pen IsNot penDefault Then penDefault.Dispose()
+            Dim x0 = ax.PaintMin, x1 = ax.PaintMax
             Dim pts As New List(Of PointF)
             For i = 0 To n - 1
                 Dim hole = cd.IsHole(ys(i))
@@ -230,7 +233,6 @@ Namespace C1.Win.C1Chart
             End If
             MyBase.OnMouseDown(e)
         End Sub
-        Private mDragScale As Boolean
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             If mDrag IsNot Nothing Then DragTo(e.Location)
@@ -253,7 +255,7 @@ Namespace C1.Win.C1Chart
                 Dim mn = mDragFrom(i, 0), mx = mDragFrom(i, 1), span = mx - mn
                 Dim d = If(i = 0, dx / p.Width, -dy / p.Height)   ' fraction of the plot, right/up positive
                 If mDragScale Then
-                    ' right/up zooms in: half the range per plot width dragged; centred on the press point
+                    ' right/up zooms in: to a quarter of the range per plot size dragged, around the press point
                     Dim f = Math.Pow(2, -2 * d)
                     Dim c = If(i = 0, mn + (mDragPt.X - p.Left) / p.Width * span, mn + (p.Bottom - mDragPt.Y) / p.Height * span)
                     If span * f > 0 Then axes(i).SetMinMax(c - (c - mn) * f, c + (mx - c) * f)
