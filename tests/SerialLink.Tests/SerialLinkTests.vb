@@ -16,7 +16,7 @@ Public Class SerialLinkTests
     Private ReadOnly mfrmHost As New Form
     Private mfrmMain As Form
     Private ReadOnly mtmrBoxes As New Timer With {.Interval = 100}
-    Private ReadOnly mstrBoxes As New List(Of String)
+    Public ReadOnly mstrBoxes As New List(Of String) ' "title: text" of each message box answered
 
     ' Starts the stand-in with COM<intPort> in the working folder and waits for the link.
     Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
@@ -72,12 +72,18 @@ Public Class SerialLinkTests
 
     ' Starts the stand-in on COM1 (the port of a new settings file) and the program the way
     ' My.MyApplication does, and waits for its start-up read. Message boxes are answered as they come.
-    Private Function StartApp(ByVal strArgs As String) As Form
+    Public Function StartApp(ByVal strArgs As String) As Form
         StartInstrument(1, strArgs)
         Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
         Dim app As Object = Activator.CreateInstance(appType, True)
         appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
         mfrmMain = DirectCast(appType.GetProperty("MainForm", ANY).GetValue(app), Form)
+        ' The settings file is named after the running executable, here the test host: the program
+        ' gets one of its own that names the help file beside the tests.
+        Dim strXml As String = Path.Combine(Path.GetTempPath(), "serial-link-" & Process.GetCurrentProcess().Id & ".xml")
+        File.WriteAllText(strXml, "<Applicateion><APPLICATION><FILE><HELP_TIF>" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _
+            "user_m_e.tif") & "</HELP_TIF></FILE></APPLICATION></Applicateion>")
+        appType.Assembly.GetType("AppExe.mMemo").GetField("gclsXml").GetValue(Nothing).FileName = strXml
         AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
         mtmrBoxes.Start()
         Dim blnRead As Boolean
@@ -87,10 +93,11 @@ Public Class SerialLinkTests
         Return mfrmMain
     End Function
 
+    ' Answers with the first button (OK, Yes); Mono's message box keeps its text in msgbox_text.
     Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each frmBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-            mstrBoxes.Add(frmBox.Text)
-            frmBox.Close()
+            mstrBoxes.Add(frmBox.Text & ": " & frmBox.GetType().GetField("msgbox_text", ANY).GetValue(frmBox))
+            frmBox.Controls.OfType(Of Button).First().PerformClick()
         Next
     End Sub
 
@@ -107,14 +114,14 @@ Public Class SerialLinkTests
     End Function
 
     ' A form's control (WithEvents fields are properties) or private field.
-    Private Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
+    Public Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
         Dim prop As Reflection.PropertyInfo = obj.GetType().GetProperty(strName, ANY)
         If prop IsNot Nothing Then Return prop.GetValue(obj)
         Return obj.GetType().GetField(strName, ANY).GetValue(obj)
     End Function
 
     ' WinForms timers need a message loop: pump it while waiting.
-    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
+    Public Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
         Dim objWatch As Stopwatch = Stopwatch.StartNew()
         Do Until fnDone()
             If objWatch.ElapsedMilliseconds > intMs Then Return False
@@ -227,7 +234,7 @@ Public Class SerialLinkTests
         Dim lamp As Object = Member(page, "ctrlErrStatus")
         Assert.True(WaitFor(Function() Member(lamp, "LampStatus") = cSystemDef.LAMP_STATUS.LAMP_BLINK, 5000), "no time-out lamp")
         Assert.Equal("", DirectCast(Member(page, "lblRcvData"), Label).Text)
-        Assert.Contains("Communication error", mstrBoxes) ' the program's time-out message
+        Assert.Contains("Communication error: The time-out error occurred.", mstrBoxes)
     End Sub
 
     <Fact>
