@@ -70,6 +70,76 @@ Public Class TransferTests
         Assert.True(DirectCast(Member(mfrmMain, "tspMain"), ToolStrip).Enabled)
     End Sub
 
+    <Fact>
+    Public Sub WriteSendsTheRowsAndTheProgramAndMarksARefusedRowRed()
+        mfrmMain = mobjApp.StartApp("--nak TEI")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        Dim row() As Object = Rows(3)
+        row(1).IsNumericValue = 45.6D
+        row(1).IsBlindChecked = True
+        DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 3
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run: it reads the maker settings again
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        grid.Rows(1).Cells(0).Value = "12.5"
+        RunJob("btnWrite", "Write: Writing process completed.", 60000)
+        Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
+        Assert.Equal(cSystemDef.SEND_STATUS.ERROR_SET, row(2).SendStatus)
+        Assert.Equal(Drawing.Color.Red, PageButton(3).BackColor)
+
+        ' A Read gives back what was written.
+        row(1).IsNumericValue = 0D
+        row(1).IsBlindChecked = False
+        DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 0
+        grid.Rows(1).Cells(0).Value = "0.0"
+        RunJob("btnRead", "Read: Reading process completed.")
+        Assert.Equal(45.6D, row(1).IsNumericValue)
+        Assert.True(row(1).IsBlindChecked)
+        Assert.Equal(3, DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex)
+        Assert.Equal("12.5", grid.Rows(1).Cells(0).Value)
+    End Sub
+
+    <Fact>
+    Public Sub RunStartAndStopRunTheInstrumentWithControlsDisabledMeanwhile()
+        mfrmMain = mobjApp.StartApp("")
+        Dim tsp As ToolStrip = Member(mfrmMain, "tspMain")
+        For Each strButton As String In {"mbtnRun", "mbtnEnd"}
+            Member(mfrmMain, strButton).PerformClick()
+            Assert.False(tsp.Enabled)
+            Assert.True(WaitFor(Function() tsp.Enabled, 3000), strButton & " left the controls disabled")
+            Assert.Equal(If(strButton = "mbtnRun", "00001", "00000"), Ask(" MD")) ' 1 running, 0 stopped
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AutoTuningStartAndStopReachTheInstrument()
+        mfrmMain = mobjApp.StartApp("")
+        RunJob("btnAtStart", "Auto-Tuning: AT started.", 5000)
+        Assert.Equal("00003", Ask(" MD")) ' auto-tuning
+        RunJob("btnAtStop", "Auto-Tuning: AT stopped.", 5000)
+        Assert.Equal("00000", Ask(" MD"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsARunningReadAndFreesTheComPageOtherwise()
+        mfrmMain = mobjApp.StartApp("")
+        Member(mfrmMain, "btnRead").PerformClick()
+        Assert.True(WaitFor(Function() Main.MainStatus = 11, 15000), "the read did not reach the program") ' GetProgram
+        RunJob("mbtnCancel", "Process interrupted: Read or write process was interrupted.", 3000)
+        Assert.Equal(0, Main.MainStatus)
+        Assert.True(DirectCast(Member(mfrmMain, "tspMain"), ToolStrip).Enabled)
+        WaitFor(Function() False, 1500)
+        Assert.DoesNotContain("Read: Reading process completed.", mobjApp.mstrBoxes)
+
+        ' A connection test to an address that does not answer holds the page until Cancel.
+        DirectCast(Member(Page(0), "txtSndCmd"), TextBox).Text = "02RPV1"
+        Member(Page(0), "btnSndCmd").PerformClick()
+        Dim grp As GroupBox = Member(Page(0), "grpBase")
+        Assert.False(grp.Enabled)
+        Member(mfrmMain, "mbtnCancel").PerformClick()
+        Assert.True(grp.Enabled)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjApp.Dispose()
     End Sub
