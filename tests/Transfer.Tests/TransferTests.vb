@@ -131,13 +131,14 @@ Public Class TransferTests
         WaitFor(Function() False, 1500)
         Assert.DoesNotContain("Read: Reading process completed.", mobjApp.mstrBoxes)
 
-        ' A connection test to an address that does not answer holds the page until Cancel.
+        ' A connection test to an address that does not answer holds the page and the link until Cancel.
         DirectCast(Member(Page(0), "txtSndCmd"), TextBox).Text = "02RPV1"
         Member(Page(0), "btnSndCmd").PerformClick()
         Dim grp As GroupBox = Member(Page(0), "grpBase")
         Assert.False(grp.Enabled)
         Member(mfrmMain, "mbtnCancel").PerformClick()
         Assert.True(grp.Enabled)
+        Assert.Equal("00000", Ask(" MD")) ' the link is free again
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -795,6 +795,10 @@ End Sub
         If minSndManu <> M_SND_CMD.CMD_MNU AndAlso minSndManu <> M_SND_CMD.CMD_VER Then Exit Sub
         Dim dlg As fMdiMain = CType(gfrmMdiMain, fMdiMain)
 
+        ' The request is dropped too, so its resends and time-out no longer hold the link.
+        mctrlCom.RetryCancel()
+        minSndManu = M_SND_CMD.IDLE
+
         dlg.ControlEnabled = True
         grpBase.Enabled = True
     End Sub
