@@ -94,8 +94,9 @@ Namespace SystemDefWrap
             [With] = 1
         End Enum
 
-        ''' <summary>Send/receive status of an item. 0 none (white/yellow), 1 error (red), 2 done (lime);
-        ''' same numbers as fWndProg.5 SetGrid*CellBackColor and uEditIfControl.SendStatus.</summary>
+        ''' <summary>Send/receive status of an item. 0 none (white/yellow), 1 write error (red), 2 read
+        ''' error or done (lime, the pages' "(G)Read Error"); same numbers as fWndProg.5
+        ''' SetGrid*CellBackColor and uEditIfControl.SendStatus.</summary>
         Public Enum SEND_STATUS As Integer
             Send_NG = 0            ' returned by uEditIfControl.SendStatus for the default colour
             YET = 0
@@ -104,15 +105,15 @@ Namespace SystemDefWrap
             ST_NO_ASSIGNMENT = 0
             OK = 0                 ' doubtful: 0 (like NORMAL in sister forms) or 2 (= Send_OK)
             Login_NG = 1           ' red
-            ERR_GET = 1
             ERR_SET = 1
-            ERROR_GET = 1
             ERROR_SET = 1
-            GETERROR = 1
             SETERROR = 1
-            RECEIVE_ERROR = 1
             SEND_ERROR = 1
             Send_OK = 2            ' lime
+            ERR_GET = 2
+            ERROR_GET = 2
+            GETERROR = 2
+            RECEIVE_ERROR = 2
             SENDED = 2
         End Enum
 

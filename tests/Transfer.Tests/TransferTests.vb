@@ -1,5 +1,4 @@
 Imports SerialLink.Tests.SerialLinkTests
-Imports SystemDef.SystemDefWrap
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -62,7 +61,7 @@ Public Class TransferTests
         Assert.Equal(1, row(0).IsComboValue)
         Assert.Equal(12.3D, row(1).IsNumericValue)
         Assert.Equal(1, row(2).IsComboSelectedIndex)
-        Assert.Equal(cSystemDef.SEND_STATUS.ERROR_GET, row(4).SendStatus)
+        Assert.Equal(Drawing.Color.Lime, Member(row(4), "chkSelect").BackColor)
         Assert.Equal(Drawing.Color.Lime, PageButton(3).BackColor)
         Assert.Equal(4, Rows(2)(0).IsComboSelectedIndex) ' program run
         Assert.Equal(1, DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex)
@@ -84,7 +83,7 @@ Public Class TransferTests
         grid.Rows(1).Cells(0).Value = "12.5"
         RunJob("btnWrite", "Write: Writing process completed.", 60000)
         Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
-        Assert.Equal(cSystemDef.SEND_STATUS.ERROR_SET, row(2).SendStatus)
+        Assert.Equal(Drawing.Color.Red, Member(row(2), "chkSelect").BackColor)
         Assert.Equal(Drawing.Color.Red, PageButton(3).BackColor)
 
         ' A Read gives back what was written.
