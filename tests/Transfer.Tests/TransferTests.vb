@@ -79,8 +79,11 @@ Public Class TransferTests
         DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 3
         Rows(2)(0).IsComboSelectedIndex = 4 ' program run: it reads the maker settings again
         Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim patt() As Object = Member(Page(2), "mctrlValuePattProg")
+        patt(0).IsNumericValue = 3D ' pattern 1 wait
         Dim grid As DataGridView = Member(Page(2), "dgdStep")
-        grid.Rows(1).Cells(0).Value = "12.5"
+        grid.Rows(1).Cells(0).Value = "12.5" ' pattern 1 step 2 temperature and time
+        grid.Rows(1).Cells(1).Value = "2"
         RunJob("btnWrite", "Write: Writing process completed.", 60000)
         Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
         Assert.Equal(Drawing.Color.Red, Member(row(2), "chkSelect").BackColor)
@@ -90,12 +93,16 @@ Public Class TransferTests
         row(1).IsNumericValue = 0D
         row(1).IsBlindChecked = False
         DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 0
+        patt(0).IsNumericValue = 0D
         grid.Rows(1).Cells(0).Value = "0.0"
+        grid.Rows(1).Cells(1).Value = "0"
         RunJob("btnRead", "Read: Reading process completed.")
         Assert.Equal(45.6D, row(1).IsNumericValue)
         Assert.True(row(1).IsBlindChecked)
         Assert.Equal(3, DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex)
+        Assert.Equal(3D, patt(0).IsNumericValue)
         Assert.Equal("12.5", grid.Rows(1).Cells(0).Value)
+        Assert.Equal("2", grid.Rows(1).Cells(1).Value)
     End Sub
 
     <Fact>
