@@ -255,17 +255,18 @@ Partial Public Class fWndProg
         Dim intStepIdx As Integer
 
         ' After a successful send, every step blind flag and every step value is deselected and
-        ' marked SENDED. Each of these arrays must hold at least gstrCmdStepProg.Length elements.
+        ' marked SENDED, but for those the device refused, which stay red. Each of these arrays
+        ' must hold at least gstrCmdStepProg.Length elements.
         For intBlindIdx = 0 To gstrCmdStepProg.Length - 1
             mProgramSetting.blnBlindSelect(intBlindIdx) = False
-            mProgramSetting.intBlindStatus(intBlindIdx) = SEND_STATUS.SENDED
+            If mProgramSetting.intBlindStatus(intBlindIdx) <> SEND_STATUS.ERR_SET Then mProgramSetting.intBlindStatus(intBlindIdx) = SEND_STATUS.SENDED
             Call SetGridBlindCellBackColor(intBlindIdx)
         Next
         For intPattIdx = 0 To mProgramSetting.intPattNum - 1
             For intStepIdx = 0 To mProgramSetting.intStepNum - 1
                 For intCmdIdx = 0 To gstrCmdStepProg.Length - 1
                     mProgramSetting.Pattern(intPattIdx).SetStep(intStepIdx).blnSelect(intCmdIdx) = False
-                    mProgramSetting.Pattern(intPattIdx).SetStep(intStepIdx).intStatus(intCmdIdx) = SEND_STATUS.SENDED
+                    If mProgramSetting.Pattern(intPattIdx).SetStep(intStepIdx).intStatus(intCmdIdx) <> SEND_STATUS.ERR_SET Then mProgramSetting.Pattern(intPattIdx).SetStep(intStepIdx).intStatus(intCmdIdx) = SEND_STATUS.SENDED
                 Next
             Next
         Next
@@ -275,6 +276,8 @@ Partial Public Class fWndProg
                 Call SetGridStepCellBackColor(intStepIdx, intCmdIdx)
             Next
         Next
+        ' Mono does not repaint a cell whose style colour changes.
+        dgdStep.Invalidate()
     End Sub
 #End Region
 
