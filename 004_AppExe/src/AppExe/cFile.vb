@@ -191,11 +191,11 @@ Public Class cFile
 
     ''' <summary>
     ''' Writes all settings as CSV to strFileName. Returns 1 on success, or 0 when the command, data
-    ''' and blind arrays differ in length or the write fails. strFileName must contain a backslash.
+    ''' and blind arrays differ in length or the write fails. strFileName must be a full path.
     ''' The folder part is found and created before the Try, so errors there reach the caller.
     ''' </summary>
     Public Function SaveFile(ByVal strFileName As String) As Integer
-        Dim strFilePath As String = strFileName.Substring(0, strFileName.LastIndexOf("\"))
+        Dim strFilePath As String = IO.Path.GetDirectoryName(strFileName)
         Dim intRtn As Integer
 
         Dim strMsg As String
