@@ -1066,10 +1066,10 @@ Public Class fMdiMain
         ' current path back under them.
         If gintOsLanguage = OS_LANGUAGE.JPN Then
             gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", IO.Path.Combine(Application.StartupPath, "user_m.tif"))
-            gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", Application.StartupPath & "\WelveDorManual.pdf")
+            gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", IO.Path.Combine(Application.StartupPath, "WelveDorManual.pdf"))
         Else
             gstrHelpFileTif = gclsXml.GetParameter("APPLICATION", "FILE", "HELP_TIF", IO.Path.Combine(Application.StartupPath, "user_m_e.tif"))
-            gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", Application.StartupPath & "\WelveDorManual_e.pdf")
+            gstrManualFile = gclsXml.GetParameter("APPLICATION", "FILE", "MANUAL_FILE", IO.Path.Combine(Application.StartupPath, "WelveDorManual_e.pdf"))
         End If
     End Sub
 
@@ -2087,7 +2087,12 @@ Public Class fMdiMain
 #Region "ボタンバーヘルプボタンクリック時の処理"
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
      Handles btnHelp.Click
-        Process.Start(gstrManualFile)
+        ' Mono does not hand a document to the desktop's viewer itself, so there xdg-open is asked.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & gstrManualFile & """")
+        Else
+            Process.Start(gstrManualFile)
+        End If
     End Sub
 #End Region
 

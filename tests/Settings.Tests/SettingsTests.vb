@@ -1,0 +1,305 @@
+Imports System.Diagnostics
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' The settings jobs, each from the program's start (My.MyApplication, English UI) with the
+' instrument stand-in (stubs/instrument/instrument.py) on COM1 in the working folder: save and
+' open, initialise, page editing, help viewer, manual, exit. Message boxes are answered with their
+' first button (OK / Yes); a file dialog is given mstrFileAnswer.
+Public Class SettingsTests
+    Implements IDisposable
+
+    Private Const ANY As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private mobjInstrument As Process
+    Private mfrmMain As Form
+    Private ReadOnly mtmrBoxes As New Windows.Forms.Timer With {.Interval = 100}
+    Private ReadOnly mstrBoxes As New List(Of String)
+    Private mstrFileAnswer As String
+    Private mintMakerReads As Integer
+    Private ReadOnly mstrBin As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "settings-tests-" & Process.GetCurrentProcess().Id)
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Directory.CreateDirectory(mstrDir)
+        AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
+        mtmrBoxes.Start()
+        AddHandler Application.ThreadException, Sub(o, ev) mstrBoxes.Add("EXC " & ev.Exception.ToString())
+    End Sub
+
+    ' Starts the stand-in once, then the program the way My.MyApplication does, and waits for
+    ' its start-up read of the maker settings.
+    Private Function StartApp(Optional ByVal strArgs As String = "") As Form
+        If mobjInstrument Is Nothing Then
+            Dim strRoot As String = mstrBin
+            Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
+                strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
+            Loop
+            File.Delete("COM1")
+            Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
+                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1 " & strArgs)
+            objInfo.UseShellExecute = False
+            objInfo.RedirectStandardInput = True
+            mobjInstrument = Process.Start(objInfo)
+            Assert.True(WaitFor(Function() File.Exists("COM1"), 5000), "the stand-in made no COM1")
+        End If
+        Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
+        Dim app As Object = Activator.CreateInstance(appType, True)
+        appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
+        mfrmMain = DirectCast(appType.GetProperty("MainForm", ANY).GetValue(app), Form)
+        ' App.xml is named after the running executable, here the test host; the test's own one
+        ' names the help and manual files beside App.exe, as an exit writes them.
+        Dim strXml As String = Path.Combine(mstrDir, "App.xml")
+        If Not File.Exists(strXml) Then File.WriteAllText(strXml, "<Applicateion><APPLICATION><FILE><HELP_TIF>" & _
+            Path.Combine(mstrBin, "user_m_e.tif") & "</HELP_TIF><MANUAL_FILE>" & Path.Combine(mstrBin, "WelveDorManual_e.pdf") & _
+            "</MANUAL_FILE></FILE></APPLICATION></Applicateion>")
+        DirectCast(Member(Nothing, "gclsXml"), AppExe.cXml).FileName = strXml
+        mintMakerReads = 0
+        AddHandler Main.OnReadMakerSettingComplete, Sub(c, d) mintMakerReads += 1
+        mfrmMain.Show()
+        Assert.True(WaitFor(Function() mintMakerReads > 0, 10000), "no maker settings read at start: " & String.Join("|", mstrBoxes))
+        Assert.Empty(mstrBoxes)
+        Return mfrmMain
+    End Function
+
+    Private ReadOnly Property Main As MainControl.uMainControl
+        Get
+            Return Member(mfrmMain, "ctrlMain")
+        End Get
+    End Property
+
+    Private Function Page(ByVal intNo As Integer) As Form
+        Return mfrmMain.MdiChildren(intNo)
+    End Function
+
+    ' A row (uEditIfControl) of a page.
+    Private Function Row(ByVal intPage As Integer, ByVal strName As String) As EditIfControl.uEditIfControl
+        Return Member(Page(intPage), strName)
+    End Function
+
+    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each frmBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+            Dim ctls As Control() = AllControls(frmBox).ToArray()
+            Dim cboName As ComboBox = ctls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+            If cboName IsNot Nothing Then ' a file dialog
+                cboName.Text = mstrFileAnswer
+                ctls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                Continue For
+            End If
+            Dim fldText As FieldInfo = frmBox.GetType().GetField("msgbox_text", ANY) ' Mono's message box draws its text
+            mstrBoxes.Add(frmBox.Text & ": " & If(fldText Is Nothing, "", fldText.GetValue(frmBox)))
+            Dim btn As Button = ctls.OfType(Of Button).FirstOrDefault()
+            If btn IsNot Nothing Then btn.PerformClick() Else frmBox.Close()
+        Next
+    End Sub
+
+    Private Shared Iterator Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
+        For Each c As Control In ctl.Controls
+            Yield c
+            For Each d As Control In AllControls(c)
+                Yield d
+            Next
+        Next
+    End Function
+
+    Private Shared Sub Click(ByVal obj As Object, ByVal strName As String)
+        Dim item As Object = Member(obj, strName)
+        If TypeOf item Is ToolStripItem Then DirectCast(item, ToolStripItem).PerformClick() Else DirectCast(item, Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' A control (WithEvents fields are properties) or field of an object, or of the module mMemo.
+    Private Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
+        Dim typ As Type = If(obj Is Nothing, GetType(AppExe.fMdiMain).Assembly.GetType("AppExe.mMemo"), obj.GetType())
+        Dim prop As PropertyInfo = typ.GetProperty(strName, ANY)
+        If prop IsNot Nothing Then Return prop.GetValue(obj)
+        Return typ.GetField(strName, ANY).GetValue(obj)
+    End Function
+
+    ' WinForms timers need a message loop: pump it while waiting.
+    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
+        Return SpinWait.SpinUntil(Function()
+                                      Application.DoEvents()
+                                      Return fnDone()
+                                  End Function, intMs)
+    End Function
+
+    ' Jobs 1 and 2: Save As writes each row's value, blind and select flag, the decimal point and
+    ' the model line; Open reads it back after the pages were reset, and the model page gets the
+    ' file's version (OnReadTypeComplete).
+    <Fact>
+    Public Sub SavedFileIsReadBackByOpen()
+        StartApp()
+        Dim rowSS As EditIfControl.uEditIfControl = Row(3, "ctrlValue01")
+        rowSS.IsSelectChecked = True
+        rowSS.IsNumericValue = 12.3D
+        Row(3, "ctrlValue02").IsBlindChecked = True
+        mstrFileAnswer = Path.Combine(mstrDir, "saved.txt")
+        Click(mfrmMain, "mnuFileSaveAs")
+        Dim strLines As String() = File.ReadAllLines(mstrFileAnswer)
+        Assert.Equal({"Type and Version,00000000,", "DP,1", "PV1,,11,1", " PS,00000,1,0", " SS,00123,1,1", "TEI,00000,0,0"}, strLines.Take(6))
+        Assert.Contains("Program Data,6,16", strLines)
+        Assert.Contains("Save: File saved", mstrBoxes)
+
+        File.WriteAllLines(mstrFileAnswer, {"Type and Version,00000000,V9.87"}.Concat(strLines.Skip(1)))
+        rowSS.IsNumericValue = 50D
+        Row(3, "ctrlValue02").IsBlindChecked = False
+        Click(mfrmMain, "btnFileOpen")
+        Assert.True(WaitFor(Function() rowSS.IsNumericValue = 12.3D, 5000), "SS not read back: " & rowSS.IsNumericValue)
+        Assert.True(Row(3, "ctrlValue02").IsBlindChecked)
+        Assert.True(rowSS.IsSelectChecked)
+        Assert.Equal("V9.87", DirectCast(Member(Page(1), "txtVer"), TextBox).Text)
+        Assert.Equal(mstrFileAnswer, DirectCast(Member(mfrmMain, "stbMain"), StatusStrip).Items("lblFileName").Text)
+    End Sub
+
+    ' Job 2: a file that is not a settings file is refused with the program's message.
+    <Fact>
+    Public Sub OpenRefusesOtherFiles()
+        StartApp()
+        mstrFileAnswer = Path.Combine(mstrDir, "other.txt")
+        File.WriteAllText(mstrFileAnswer, "hello,world" & vbCrLf)
+        Row(3, "ctrlValue01").IsNumericValue = 50D
+        Click(mfrmMain, "btnFileOpen")
+        Assert.True(WaitFor(Function() mstrBoxes.Any(Function(s) s.StartsWith("File Read Error: ")), 5000), String.Join("|", mstrBoxes))
+        Assert.Contains("could not open the file", mstrBoxes.Last())
+        Assert.Equal(50D, Row(3, "ctrlValue01").IsNumericValue)
+        Assert.Equal("", DirectCast(Member(mfrmMain, "stbMain"), StatusStrip).Items("lblFileName").Text)
+    End Sub
+
+    ' Job 3: Initialize > loader asks, puts the pages back to their defaults and reads the maker
+    ' settings again.
+    <Fact>
+    Public Sub InitializeRestoresDefaultsAndRereadsMakerSettings()
+        StartApp()
+        Row(3, "ctrlValue01").IsSelectChecked = True
+        Row(3, "ctrlValue01").IsNumericValue = 50D
+        Row(4, "ctrlValue01").IsBlindChecked = True
+        Click(mfrmMain, "mnuInitLoader")
+        Assert.Contains("Initial value setting: Welvedor will be set to initial value, OK?", mstrBoxes)
+        Assert.True(WaitFor(Function() mintMakerReads = 2, 5000), "no second maker-settings read")
+        Assert.Equal(0D, Row(3, "ctrlValue01").IsNumericValue)
+        Assert.False(Row(3, "ctrlValue01").IsSelectChecked)
+        Assert.False(Row(4, "ctrlValue01").IsBlindChecked)
+    End Sub
+
+    ' Job 4: the Com page's All on ticks every row of the other pages; the Loader Setting menu
+    ' and the page buttons switch pages.
+    <Fact>
+    Public Sub ComPageAllOnSelectsEveryRowAndMenuSwitchesPage()
+        StartApp()
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        Dim rows = {3, 4, 5}.SelectMany(Function(p) DirectCast(Member(Page(p), "mctrlValue"), EditIfControl.uEditIfControl())).ToArray()
+        Assert.Equal(21, rows.Length)
+        Assert.All(rows, Sub(r) Assert.True(r.IsSelectChecked, r.Name))
+        DirectCast(DirectCast(Member(mfrmMain, "mnuFunction"), ToolStripMenuItem).DropDownItems(2), ToolStripMenuItem).PerformClick()
+        Assert.True(Page(4).Visible)
+        Assert.False(Page(0).Visible)
+    End Sub
+
+    ' Job 4: a step temperature typed above the upper limit SLH is held to it, and the step is
+    ' marked selected (yellow).
+    <Fact>
+    Public Sub StepGridHoldsTemperatureToTheLimit()
+        StartApp()
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        grid.Rows(0).Cells(0).Value = "500.0"
+        Assert.Equal("200.0", grid.Rows(0).Cells(0).Value)
+        Assert.Equal(Drawing.Color.Yellow, grid.Rows(0).Cells(0).Style.BackColor)
+    End Sub
+
+    ' Job 5: a row's Help button shows the viewer at the row's page; Next, Zoom + and Close work.
+    <Fact>
+    Public Sub RowHelpShowsItsPage()
+        StartApp()
+        DirectCast(Member(mfrmMain, "mrdoFunc"), RadioButton())(3).PerformClick()
+        Click(Row(3, "ctrlValue02"), "btnHelp")
+        Dim dlg As Form = Member(Nothing, "gdlgHelp")
+        Assert.True(dlg.Visible)
+        Assert.Equal(12, Member(dlg, "PageNo"))
+        Click(dlg, "btnPageNext")
+        Assert.Equal(13, Member(dlg, "PageNo"))
+        Click(dlg, "btnZoomIn")
+        Assert.Equal(3, Member(dlg, "intIdx"))
+        Click(dlg, "btnClose")
+        Assert.False(dlg.Visible)
+    End Sub
+
+    ' Job 6: toolbar Help hands the English manual beside the program to the desktop's viewer
+    ' (stubs/xdg-open stands in for it and logs the path).
+    <Fact>
+    Public Sub ToolbarHelpOpensTheManual()
+        StartApp()
+        Dim strLog As String = Path.Combine(mstrDir, "xdg-open.log")
+        Dim strStub As String = Path.GetFullPath(Path.Combine(mstrBin, "..", "..", "..", "..", "..", "stubs", "xdg-open"))
+        Environment.SetEnvironmentVariable("PATH", strStub & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", strLog)
+        Click(mfrmMain, "btnHelp")
+        Assert.True(WaitFor(Function() File.Exists(strLog), 5000), "xdg-open was not run")
+        Dim strManual As String = File.ReadAllText(strLog).Trim()
+        Assert.Equal(Path.Combine(mstrBin, "WelveDorManual_e.pdf"), strManual)
+        Assert.StartsWith("%PDF-", File.ReadAllText(strManual))
+    End Sub
+
+    ' Job 7: Exit asks, writes the communication settings to App.xml, and the next start reads
+    ' them back.
+    <Fact>
+    Public Sub ExitSavesSettingsReadAtNextStart()
+        StartApp()
+        DirectCast(Member(Page(0), "nudTimeOut"), NumericUpDown).Value = 1500
+        Click(Page(0), "btnApply")
+        Click(mfrmMain, "mnuEnd")
+        Assert.Contains("Exit: Ok to exit?", mstrBoxes)
+        Assert.False(mfrmMain.Visible)
+        Assert.Contains("<TimeOut>1500</TimeOut>", File.ReadAllText(Path.Combine(mstrDir, "App.xml")))
+        mstrBoxes.Clear()
+        StartApp()
+        Assert.Equal(1500, Main.ComSettings.intTimeOut)
+        Assert.Equal(1500D, DirectCast(Member(Page(0), "nudTimeOut"), NumericUpDown).Value)
+    End Sub
+
+    ' Job 8: under an English UI culture no page, menu or row shows a Japanese text.
+    <Fact>
+    Public Sub EnglishCultureShowsNoJapaneseText()
+        StartApp()
+        Dim texts As New List(Of String)
+        For Each frm As Form In {mfrmMain}.Concat(mfrmMain.MdiChildren).Concat({DirectCast(Member(Nothing, "gdlgHelp"), Form)})
+            texts.AddRange(New Control() {frm}.Concat(AllControls(frm)).Select(Function(c) c.Name & "=" & c.Text))
+            texts.AddRange(AllControls(frm).OfType(Of ComboBox).SelectMany(Function(c) c.Items.Cast(Of Object).Select(Function(i) c.Name & "=" & i.ToString())))
+            texts.AddRange(AllControls(frm).OfType(Of DataGridView).SelectMany(Function(g) g.Columns.Cast(Of DataGridViewColumn).Select(Function(c) g.Name & "=" & c.HeaderText)))
+            texts.AddRange(AllControls(frm).OfType(Of ToolStrip).SelectMany(Function(t) MenuTexts(t.Items)))
+        Next
+        Assert.Empty(texts.Where(Function(s) s.Any(Function(ch) ch >= ChrW(&H3000))))
+    End Sub
+
+    Private Shared Iterator Function MenuTexts(ByVal items As ToolStripItemCollection) As IEnumerable(Of String)
+        For Each item As ToolStripItem In items
+            Yield item.Name & "=" & item.Text & " " & item.ToolTipText
+            If TypeOf item Is ToolStripDropDownItem Then
+                For Each s As String In MenuTexts(DirectCast(item, ToolStripDropDownItem).DropDownItems)
+                    Yield s
+                Next
+            End If
+        Next
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mtmrBoxes.Stop()
+        If mfrmMain IsNot Nothing AndAlso Not mfrmMain.IsDisposed Then
+            Main.CtrlEnabled = False
+            mfrmMain.Dispose()
+        End If
+        Dim dlg As Form = Member(Nothing, "gdlgHelp")
+        If dlg IsNot Nothing Then dlg.Hide()
+        If mobjInstrument IsNot Nothing Then
+            mobjInstrument.StandardInput.Close()
+            If Not mobjInstrument.WaitForExit(3000) Then mobjInstrument.Kill()
+        End If
+        Directory.Delete(mstrDir, True)
+    End Sub
+
+End Class
