@@ -130,19 +130,19 @@ Public Class SettingsTests
     End Function
 
     ' Jobs 1 and 2: Save As writes each row's value, blind and select flag, the decimal point and
-    ' the model line; Open reads it back after the pages were reset, and the model page gets the
-    ' file's version (OnReadTypeComplete).
+    ' the model line; Open reads it back after the pages were reset (a value below the reset
+    ' limits too), and the model page gets the file's version (OnReadTypeComplete).
     <Fact>
     Public Sub SavedFileIsReadBackByOpen()
         StartApp()
         Dim rowSS As EditIfControl.uEditIfControl = Row(3, "ctrlValue01")
         rowSS.IsSelectChecked = True
-        rowSS.IsNumericValue = 12.3D
+        rowSS.IsNumericValue = -10.5D
         Row(3, "ctrlValue02").IsBlindChecked = True
         mstrFileAnswer = Path.Combine(mstrDir, "saved.txt")
         Click(mfrmMain, "mnuFileSaveAs")
         Dim strLines As String() = File.ReadAllLines(mstrFileAnswer)
-        Assert.Equal({"Type and Version,00000000,", "DP,1", "PV1,,11,1", " PS,00000,1,0", " SS,00123,1,1", "TEI,00000,0,0"}, strLines.Take(6))
+        Assert.Equal({"Type and Version,00000000,", "DP,1", "PV1,,11,1", " PS,00000,1,0", " SS,-0105,1,1", "TEI,00000,0,0"}, strLines.Take(6))
         Assert.Contains("Program Data,6,16", strLines)
         Assert.Contains("Save: File saved", mstrBoxes)
 
@@ -150,7 +150,7 @@ Public Class SettingsTests
         rowSS.IsNumericValue = 50D
         Row(3, "ctrlValue02").IsBlindChecked = False
         Click(mfrmMain, "btnFileOpen")
-        Assert.True(WaitFor(Function() rowSS.IsNumericValue = 12.3D, 5000), "SS not read back: " & rowSS.IsNumericValue)
+        Assert.True(WaitFor(Function() rowSS.IsNumericValue = -10.5D, 5000), "SS not read back: " & rowSS.IsNumericValue)
         Assert.True(Row(3, "ctrlValue02").IsBlindChecked)
         Assert.True(rowSS.IsSelectChecked)
         Assert.Equal("V9.87", DirectCast(Member(Page(1), "txtVer"), TextBox).Text)

@@ -760,8 +760,11 @@ Public Class fMdiMain
             ' ctrlMain.SendCommand is passed in before it is replaced from the file.
             If mclsFile.LoadFile(dlg.FileName, ctrlMain.SendCommand) = 1 Then
                 ' InitLoader resets the limits, so the file's decimal point must be applied after
-                ' it.
+                ' it. The device's limits are put back until its new reply, or the rows would hold
+                ' the file's values to the reset ones.
+                Dim intDP As Integer = mclsLimitParam.ValDP, decSLH As Decimal = mclsLimitParam.ValSLH, decSLL As Decimal = mclsLimitParam.ValSLL
                 InitLoader()
+                mclsLimitParam.ValDP = intDP : mclsLimitParam.ValSLH = decSLH : mclsLimitParam.ValSLL = decSLL
                 frmComSettings = DirectCast(gfrmMdiChild(0), fWndComSettings)
                 frmSEt01 = DirectCast(gfrmMdiChild(3), fWndSEt01)
                 frmSEt02 = DirectCast(gfrmMdiChild(4), fWndSEt02)
