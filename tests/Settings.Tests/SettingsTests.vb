@@ -212,6 +212,21 @@ Public Class SettingsTests
         Assert.Equal(Drawing.Color.Yellow, grid.Rows(0).Cells(0).Style.BackColor)
     End Sub
 
+    ' Job 4: a new decimal point from the maker settings (here those of an instrument with none)
+    ' rescales the values shown: 25.5 on the program page's step grid and 12.3 on SEt01 are cut.
+    <Fact>
+    Public Sub DecimalPointChangeRescalesValues()
+        StartApp()
+        Row(2, "ctrlValueRunMode").IsComboSelectedIndex = 4 ' run program: the step grid is shown
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        grid.Rows(0).Cells(0).Value = "25.5"
+        Row(3, "ctrlValue01").IsNumericValue = 12.3D
+        mfrmMain.GetType().GetMethod("ctrlMain_OnReadMakerSettingComplete", ANY).Invoke(mfrmMain, {Member(Nothing, "gstrMakerSettingCmd"), _
+            New String() {"00001", "00002", "00003", "00004", "00005", "00006", "00007", "00000", "02000", "-0500"}})
+        Assert.Equal("25", grid.Rows(0).Cells(0).Value)
+        Assert.Equal(12D, Row(3, "ctrlValue01").IsNumericValue)
+    End Sub
+
     ' Job 5: a row's Help button shows the viewer at the row's page; Next, Zoom + and Close work.
     <Fact>
     Public Sub RowHelpShowsItsPage()
