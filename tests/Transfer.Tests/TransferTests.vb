@@ -1,0 +1,148 @@
+Imports SerialLink.Tests.SerialLinkTests
+Imports SystemDef.SystemDefWrap
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' The transfer jobs from the program's start against the instrument stand-in: toolbar Read and
+' Write, left-panel Run start / Run stop / Cancel, toolbar auto-tuning. SerialLinkTests starts the
+' stand-in on COM1 and the program, and answers each message box with its first button (OK, Yes).
+Public Class TransferTests
+    Implements IDisposable
+
+    Private ReadOnly mobjApp As New SerialLink.Tests.SerialLinkTests
+    Private mfrmMain As Form
+
+    Private ReadOnly Property Main As MainControl.uMainControl
+        Get
+            Return Member(mfrmMain, "ctrlMain")
+        End Get
+    End Property
+
+    Private Function Page(ByVal intNo As Integer) As Form
+        Return mfrmMain.MdiChildren(intNo)
+    End Function
+
+    ' The value rows (uEditIfControl) of a page.
+    Private Function Rows(ByVal intNo As Integer) As Object()
+        Return Member(Page(intNo), "mctrlValue")
+    End Function
+
+    Private Function PageButton(ByVal intNo As Integer) As RadioButton
+        Return DirectCast(Member(mfrmMain, "mrdoFunc"), RadioButton())(intNo)
+    End Function
+
+    ' Clicks a toolbar or left-panel button and waits for the message box that ends the job.
+    Private Sub RunJob(ByVal strButton As String, ByVal strEnd As String, Optional ByVal intMs As Integer = 30000)
+        Dim objButton As Object = Member(mfrmMain, strButton)
+        objButton.PerformClick()
+        Assert.True(WaitFor(Function() mobjApp.mstrBoxes.Contains(strEnd), intMs), "no """ & strEnd & """: " & String.Join(" | ", mobjApp.mstrBoxes))
+    End Sub
+
+    ' Asks the stand-in for one value over the program's own link (between jobs).
+    Private Function Ask(ByVal strCmd As String) As String
+        Dim ctrl As Rs232cControl.uRs232cControl = Main.ctrlRs232c
+        Dim strData As String = Nothing
+        Dim fn As Rs232cControl.uRs232cControl.OnReadResponseEventHandler = Sub(c, d) strData = d
+        AddHandler ctrl.OnReadResponse, fn
+        Assert.Equal(1, ctrl.SendReadRequest(1, strCmd))
+        WaitFor(Function() strData IsNot Nothing, 3000)
+        RemoveHandler ctrl.OnReadResponse, fn
+        Return strData
+    End Function
+
+    <Fact>
+    Public Sub ReadShowsTheInstrumentsValuesAndMarksARefusedRowLime()
+        mfrmMain = mobjApp.StartApp("--set PS=00001 --set SS=00123 --set TEI=00001 --set PRO=00005 --nak PVS")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        Dim prg As ToolStripProgressBar = DirectCast(Member(mfrmMain, "stbMain"), StatusStrip).Items("prgStatus")
+        Dim intMax As Integer
+        AddHandler Main.OnProgresStatusChanged, Sub(c, t) intMax = Math.Max(intMax, prg.Value)
+        RunJob("btnRead", "Read: Reading process completed.")
+        Dim row() As Object = Rows(3)
+        Assert.Equal(1, row(0).IsComboValue)
+        Assert.Equal(12.3D, row(1).IsNumericValue)
+        Assert.Equal(1, row(2).IsComboSelectedIndex)
+        Assert.Equal(cSystemDef.SEND_STATUS.ERROR_GET, row(4).SendStatus)
+        Assert.Equal(Drawing.Color.Lime, PageButton(3).BackColor)
+        Assert.Equal(4, Rows(2)(0).IsComboSelectedIndex) ' program run
+        Assert.Equal(1, DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex)
+        Assert.True(intMax > 0)
+        Assert.True(DirectCast(Member(mfrmMain, "tspMain"), ToolStrip).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub WriteSendsTheRowsAndTheProgramAndMarksARefusedRowRed()
+        mfrmMain = mobjApp.StartApp("--nak TEI")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        Dim row() As Object = Rows(3)
+        row(1).IsNumericValue = 45.6D
+        row(1).IsBlindChecked = True
+        DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 3
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run: it reads the maker settings again
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        grid.Rows(1).Cells(0).Value = "12.5"
+        RunJob("btnWrite", "Write: Writing process completed.", 60000)
+        Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
+        Assert.Equal(cSystemDef.SEND_STATUS.ERROR_SET, row(2).SendStatus)
+        Assert.Equal(Drawing.Color.Red, PageButton(3).BackColor)
+
+        ' A Read gives back what was written.
+        row(1).IsNumericValue = 0D
+        row(1).IsBlindChecked = False
+        DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex = 0
+        grid.Rows(1).Cells(0).Value = "0.0"
+        RunJob("btnRead", "Read: Reading process completed.")
+        Assert.Equal(45.6D, row(1).IsNumericValue)
+        Assert.True(row(1).IsBlindChecked)
+        Assert.Equal(3, DirectCast(Member(Page(0), "cboBlind"), ComboBox).SelectedIndex)
+        Assert.Equal("12.5", grid.Rows(1).Cells(0).Value)
+    End Sub
+
+    <Fact>
+    Public Sub RunStartAndStopRunTheInstrumentWithControlsDisabledMeanwhile()
+        mfrmMain = mobjApp.StartApp("")
+        Dim tsp As ToolStrip = Member(mfrmMain, "tspMain")
+        For Each strButton As String In {"mbtnRun", "mbtnEnd"}
+            Member(mfrmMain, strButton).PerformClick()
+            Assert.False(tsp.Enabled)
+            Assert.True(WaitFor(Function() tsp.Enabled, 3000), strButton & " left the controls disabled")
+            Assert.Equal(If(strButton = "mbtnRun", "00001", "00000"), Ask(" MD")) ' 1 running, 0 stopped
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AutoTuningStartAndStopReachTheInstrument()
+        mfrmMain = mobjApp.StartApp("")
+        RunJob("btnAtStart", "Auto-Tuning: AT started.", 5000)
+        Assert.Equal("00003", Ask(" MD")) ' auto-tuning
+        RunJob("btnAtStop", "Auto-Tuning: AT stopped.", 5000)
+        Assert.Equal("00000", Ask(" MD"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsARunningReadAndFreesTheComPageOtherwise()
+        mfrmMain = mobjApp.StartApp("")
+        Member(mfrmMain, "btnRead").PerformClick()
+        Assert.True(WaitFor(Function() Main.MainStatus = 11, 15000), "the read did not reach the program") ' GetProgram
+        RunJob("mbtnCancel", "Process interrupted: Read or write process was interrupted.", 3000)
+        Assert.Equal(0, Main.MainStatus)
+        Assert.True(DirectCast(Member(mfrmMain, "tspMain"), ToolStrip).Enabled)
+        WaitFor(Function() False, 1500)
+        Assert.DoesNotContain("Read: Reading process completed.", mobjApp.mstrBoxes)
+
+        ' A connection test to an address that does not answer holds the page and the link until Cancel.
+        DirectCast(Member(Page(0), "txtSndCmd"), TextBox).Text = "02RPV1"
+        Member(Page(0), "btnSndCmd").PerformClick()
+        Dim grp As GroupBox = Member(Page(0), "grpBase")
+        Assert.False(grp.Enabled)
+        Member(mfrmMain, "mbtnCancel").PerformClick()
+        Assert.True(grp.Enabled)
+        Assert.Equal("00000", Ask(" MD")) ' the link is free again
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjApp.Dispose()
+    End Sub
+
+End Class
