@@ -263,10 +263,10 @@ Public Class mThreadMeasure
                 mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
             ElseIf (strData(intTempIdx02) = "") Then
                 mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
-            ElseIf (strData(intTempIdx01) = CDec(1000000).ToString) Then 'DMY処理
-                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx01))
-            ElseIf (strData(intTempIdx01) = CDec(1000001).ToString) Then 'DMY処理
-                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx01))
+            ElseIf (strData(intTempIdx02) = CDec(1000000).ToString) Then 'DMY処理
+                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx02))
+            ElseIf (strData(intTempIdx02) = CDec(1000001).ToString) Then 'DMY処理
+                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx02))
             Else
                 'データビット演算
                 Select Case mTrendMemo.gTrendSetting.DOSet(intTempIdx01).intSelIdx

@@ -957,9 +957,9 @@ CONFIG_COLOR:
 
         Try
 
-            ' strFileName must contain a backslash. Otherwise LastIndexOf returns -1, Substring
-            ' throws, and the save returns 0.
-            strTempPath = strFileName.Substring(0, strFileName.LastIndexOf("\"))
+            ' The folder ends at the last "\" or "/"; a name with neither makes Substring throw, and
+            ' the save returns 0.
+            strTempPath = strFileName.Substring(0, strFileName.LastIndexOfAny("\/".ToCharArray()))
             ''check the directory is exist or not!
             If System.IO.Directory.Exists(strTempPath) = False Then
                 'If the directory doesn't exist, create it.
