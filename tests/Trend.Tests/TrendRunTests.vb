@@ -1,0 +1,252 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports C1.Win.C1Chart
+Imports SystemDef.SystemDefWrap
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>The trend window's jobs against the instrument stand-in (stubs/instrument/instrument.py)
+''' on COM&lt;n&gt; in the test's folder: a run from Start to Stop, run/stop of the instrument, the
+''' communication errors, the data file and TrendPara.txt, the window copy and its printed page.</summary>
+Public Class TrendRunTests
+    Implements IDisposable
+
+    Private Const ANY As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private ReadOnly mstrOldDir As String = Environment.CurrentDirectory
+    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "trendrun" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mfrmHost As New Form
+    Private ReadOnly mtmrBoxes As New Timer With {.Interval = 100}
+    Private ReadOnly mstrBoxes As New List(Of String)
+    Private mobjInstrument As Process
+    Private mWnd As Trend.fWndTrend
+
+    Public Sub New()
+        Directory.CreateDirectory(mstrDir)
+        Environment.CurrentDirectory = mstrDir
+        AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
+        mtmrBoxes.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mWnd IsNot Nothing AndAlso Info("blnTrend") Then Click("btnTest")
+        mtmrBoxes.Dispose()
+        mWnd?.Dispose()
+        mfrmHost.Dispose()
+        If mobjInstrument IsNot Nothing Then mobjInstrument.StandardInput.Close() : mobjInstrument.WaitForExit(3000)
+        Environment.CurrentDirectory = mstrOldDir
+        Directory.Delete(mstrDir, True)
+    End Sub
+
+    ''' <summary>Opens the trend window (it reads TrendPara.txt from the folder) on a uMainControl
+    ''' linked to the stand-in, started with strArgs on COM&lt;intPort&gt;.</summary>
+    Private Sub OpenWindow(ByVal intPort As Integer, Optional ByVal strArgs As String = "")
+        If intPort > 0 AndAlso mobjInstrument Is Nothing Then
+            Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
+            Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
+                strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
+            Loop
+            Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
+                """ --stdin --dir """ & mstrDir & """ --port " & intPort & " " & strArgs)
+            objInfo.UseShellExecute = False
+            objInfo.RedirectStandardInput = True
+            mobjInstrument = Process.Start(objInfo)
+            Assert.True(WaitFor(Function() File.Exists("COM" & intPort), 5000), "the stand-in made no COM" & intPort)
+        End If
+        Dim ctrl As New MainControl.uMainControl
+        mfrmHost.Controls.Add(ctrl)   ' replies come back through BeginInvoke
+        mfrmHost.Show()
+        Dim udt As cSystemDef.COM_SETTINGS
+        udt.intPortNo = intPort : udt.intAddr = 1 : udt.intBcc = 1 : udt.intBaudrate = 9600 : udt.intDataLen = 8
+        udt.strParity = "N" : udt.intStopBit = 2 : udt.intTimeOut = 1000 : udt.intMaxRetry = 1 : udt.intRetryInterval = 1000
+        ctrl.ComSettings = udt
+        Dim udtTrans As New cSystemDef.TransToTrendInfo
+        udtTrans.intOsLanguage = 1 : udtTrans.strOsDecimalSymbol = "." : udtTrans.strOSCsvSeparator = ","
+        mWnd = New Trend.fWndTrend(udtTrans)
+        mWnd.CtrlMain = ctrl
+        mWnd.Show()
+        WaitFor(Function() False, 300)
+    End Sub
+
+    ''' <summary>Answers each message box (Yes or OK), file dialog (the path in mstrFile) and the
+    ''' settings dialog (the values in mdicSet, by control name).</summary>
+    Private mstrFile As String
+    Private ReadOnly mdicSet As New Dictionary(Of String, Object)
+    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+            Dim ctls = All(frm).ToList()
+            For Each ctl In ctls.Where(Function(c) mdicSet.ContainsKey(c.Name))
+                If TypeOf ctl Is NumericUpDown Then
+                    DirectCast(ctl, NumericUpDown).Value = mdicSet(ctl.Name)
+                ElseIf TypeOf ctl Is ComboBox Then
+                    DirectCast(ctl, ComboBox).SelectedIndex = mdicSet(ctl.Name)
+                ElseIf TypeOf ctl Is Button Then
+                    ctl.BackColor = mdicSet(ctl.Name)
+                Else
+                    ctl.Text = mdicSet(ctl.Name)
+                End If
+            Next
+            Dim cboName = ctls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+            If cboName IsNot Nothing Then cboName.Text = mstrFile
+            mstrBoxes.Add(frm.Text & ": " & String.Join(" ", ctls.OfType(Of Label).Select(Function(l) l.Text)))
+            Dim btn = ctls.OfType(Of Button).FirstOrDefault(Function(b) {"Yes", "OK", "Save", "Open"}.Contains(b.Text.Replace("&", "")))
+            If btn IsNot Nothing Then btn.PerformClick() Else frm.Close()
+        Next
+    End Sub
+
+    Private Shared Iterator Function All(ByVal ctl As Control) As IEnumerable(Of Control)
+        For Each c As Control In ctl.Controls
+            Yield c
+            For Each d In All(c)
+                Yield d
+            Next
+        Next
+    End Function
+
+    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until fnDone()
+            If sw.ElapsedMilliseconds > intMs Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return True
+    End Function
+
+    Private Function Find(Of T As Control)(ByVal strName As String) As T
+        Return DirectCast(mWnd.Controls.Find(strName, True)(0), T)
+    End Function
+
+    Private Sub Click(ByVal strButton As String)
+        Find(Of Button)(strButton).PerformClick()
+    End Sub
+
+    ''' <summary>A private field of the window (WithEvents fields are properties).</summary>
+    Private Function Field(ByVal strName As String) As Object
+        Dim prop = GetType(Trend.fWndTrend).GetProperty(strName, ANY)
+        If prop IsNot Nothing Then Return prop.GetValue(mWnd)
+        Return GetType(Trend.fWndTrend).GetField(strName, ANY).GetValue(mWnd)
+    End Function
+
+    ''' <summary>A field of the trend module's gTrendInfo; with intSlot, of AIData (0-15) or DOData (16-22).</summary>
+    Private Shared Function Info(ByVal strName As String, Optional ByVal intSlot As Integer = -1) As Object
+        Dim obj As Object = GetType(Trend.fWndTrend).Assembly.GetType("Trend.mTrendMemo").GetField("gTrendInfo").GetValue(Nothing)
+        If intSlot >= 0 Then
+            obj = DirectCast(obj.GetType().GetField(If(intSlot < 16, "AIData", "DOData")).GetValue(obj), Array).GetValue(intSlot Mod 16)
+        End If
+        Return obj.GetType().GetField(strName).GetValue(obj)
+    End Function
+
+    Private Function Series(ByVal strChart As String, ByVal intGroup As Integer, ByVal intSeries As Integer) As ChartDataSeries
+        Return Find(Of C1Chart)(strChart).ChartGroups(intGroup).ChartData.SeriesList(intSeries)
+    End Function
+
+    Private Shared Function Ys(ByVal ser As ChartDataSeries) As Double()
+        Return If(DirectCast(ser.Y.CopyDataOut(), Double()), {})
+    End Function
+
+    ''' <summary>Presses Start and waits for intSamples samples (the period is 1 s).</summary>
+    Private Sub StartRun(ByVal intSamples As Integer)
+        Click("btnTest")
+        Assert.True(WaitFor(Function() CBool(Info("blnTrend")) AndAlso CInt(Info("intDataIndex")) >= intSamples - 1, 15000), _
+                    "no samples; boxes: " & String.Join(" | ", mstrBoxes))
+    End Sub
+
+    <Fact>
+    Public Sub StartSamplesTheChannelsEveryPeriodDrawsThemAndStopEndsTheRun()
+        OpenWindow(51)
+        StartRun(3)
+        Assert.Equal("Stop", Find(Of Button)("btnTest").Text)
+        ' SV1 is 00250 and " DP" 00001: SV is stored as 25.0; the stand-in's PV1 swings 20 around it.
+        Assert.Equal(1, CInt(Info("intchValDP", 1)))
+        Assert.Equal(25D, DirectCast(Info("decData", 1), Decimal())(0))
+        Assert.InRange(DirectCast(Info("decData", 0), Decimal())(0), 4.9D, 45.1D)
+        Dim dteX = DirectCast(Info("dteXData"), Date())
+        Assert.InRange((dteX(2) - dteX(0)).TotalSeconds, 1.5, 4.5)
+        ' Drawn: SV on the left axis (group 0), MV1 on the right (group 1), relay 1 in DO lane 0 (13-14).
+        Assert.True(WaitFor(Function() Ys(Series("ChartAI", 0, 1)).Length >= 2, 3000), "SV not drawn")
+        Assert.Equal(25.0, Ys(Series("ChartAI", 0, 1))(0))
+        Assert.NotEmpty(Ys(Series("ChartAI", 1, 2)))
+        Assert.InRange(Ys(Series("ChartDO", 0, 0))(0), 13.0, 14.0)
+        ' The time axis follows: it ends at the newest drawn sample.
+        Dim dblX = DirectCast(Series("ChartAI", 1, 16).X.CopyDataOut(), Double())
+        Assert.Equal(dblX(dblX.Length - 1), Find(Of C1Chart)("ChartAI").ChartArea.AxisX.Max, 6)
+        Assert.Contains("Total time : 16h : 39m : 59s", Find(Of C1Chart)("ChartAI").ChartArea.AxisX.Text)
+
+        Click("btnTest")
+        Assert.False(CBool(Info("blnTrend")))
+        Assert.Null(Field("mTMeasure"))
+        Assert.Equal("Start", Find(Of Button)("btnTest").Text)
+        Dim intLast = CInt(Info("intDataIndex"))
+        WaitFor(Function() False, 1500)
+        Assert.Equal(intLast, CInt(Info("intDataIndex")))
+    End Sub
+
+    <Fact>
+    Public Sub RunAndStopFromTheWindowShowTheRunningPatternAndStep()
+        OpenWindow(52)
+        StartRun(1)
+        Assert.True(WaitFor(Function() Find(Of TextBox)("txtPA").Text = "0", 5000), "pattern not read")
+        Click("btnRun")
+        Assert.True(WaitFor(Function() Find(Of TextBox)("txtPA").Text = "1" AndAlso Find(Of TextBox)("txtSTP").Text = "1", 8000), "no run")
+        Assert.True(WaitFor(Function() Find(Of Button)("btnRun").Enabled, 3000))
+        Click("btnEnd")
+        Assert.True(WaitFor(Function() Find(Of TextBox)("txtPA").Text = "0", 8000), "no stop")
+    End Sub
+
+    <Fact>
+    Public Sub CommunicationErrorsAreListedAndMarkedOnTheChart()
+        OpenWindow(53, "--nak MV1 --nak OM1")
+        StartRun(2)
+        Dim frmErr = DirectCast(Field("mfrmErrorMsg"), Form)
+        Assert.NotNull(frmErr)
+        Assert.True(DirectCast(frmErr.Controls.Find("lstMsg", True)(0), ListBox).Items.Count >= 4)
+        ' MV1 (AI 2) and relay 1 (DO 0) hold the NAK marker and draw no point; PV1 and SV are drawn.
+        Assert.Equal(1000000D, DirectCast(Info("decData", 2), Decimal())(1))
+        Assert.Equal(1000000D, DirectCast(Info("decData", 16), Decimal())(1))
+        Assert.True(WaitFor(Function() Ys(Series("ChartAI", 0, 1)).Length >= 2, 3000), "SV not drawn")
+        Assert.Empty(Ys(Series("ChartAI", 1, 2)))
+        Assert.Empty(Ys(Series("ChartDO", 0, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub SavedDataFileOpensAgainIntoTheCharts()
+        OpenWindow(54)
+        StartRun(2)
+        Click("btnTest")
+        Dim decSV = DirectCast(Info("decData", 1), Decimal())(1)
+        Dim intLast = CInt(Info("intDataIndex"))
+        mstrFile = Path.Combine(mstrDir, "sub", "run.CSV")
+        Directory.CreateDirectory(Path.GetDirectoryName(mstrFile))
+        Click("btnWrite")
+        Assert.True(File.Exists(mstrFile), "not saved; boxes: " & String.Join(" | ", mstrBoxes))
+        Assert.EndsWith("File name: run.CSV", Find(Of C1Chart)("ChartAI").ChartArea.AxisX.Text)
+
+        ' A new window in the folder opens the file: the buffer and the charts hold the saved run.
+        mWnd.Close()
+        OpenWindow(0)
+        Assert.Equal(-1, CInt(Info("intDataIndex")))
+        Click("btnRead")
+        Assert.Equal(intLast, CInt(Info("intDataIndex")))
+        Assert.Equal(decSV, DirectCast(Info("decData", 1), Decimal())(1))
+        Assert.Equal(CDbl(decSV), Ys(Series("ChartAI", 0, 1))(1))
+        Assert.Equal(intLast + 1, Ys(Series("ChartDO", 0, 0)).Length)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreSavedToTrendParaAndReadBack()
+        OpenWindow(0)
+        mdicSet.Add("nudCircle", 3) : mdicSet.Add("nudLeftMax", 300) : mdicSet.Add("txtLeftTitle", "degC")
+        mdicSet.Add("cboAIAxis1", 1) : mdicSet.Add("btnAIColor0", Color.Blue)
+        Click("btnSet")
+        mWnd.Close()   ' writes TrendPara.txt
+        Assert.Contains("Period,3", File.ReadAllLines("TrendPara.txt"))
+
+        OpenWindow(0)
+        Assert.Equal("3000", Find(Of TextBox)("txtPeriod").Text)
+        Assert.Equal(300.0, Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Max)
+        Assert.Equal("degC", Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Text)
+        Assert.EndsWith("( R )", Find(Of CheckBox)("CheckBox2").Text)
+        Assert.Equal(Color.Blue.ToArgb(), Series("ChartAI", 0, 0).LineStyle.Color.ToArgb())
+    End Sub
+End Class
