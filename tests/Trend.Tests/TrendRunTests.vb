@@ -38,9 +38,8 @@ Public Class TrendRunTests
         Directory.Delete(mstrDir, True)
     End Sub
 
-    ''' <summary>Opens the trend window (it reads TrendPara.txt from the folder) on a uMainControl
-    ''' linked to the stand-in, started with strArgs on COM&lt;intPort&gt;.</summary>
-    Private Sub OpenWindow(ByVal intPort As Integer, Optional ByVal strArgs As String = "")
+    ''' <summary>Starts the stand-in with strArgs on COM&lt;intPort&gt; in the test's folder (once).</summary>
+    Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
         If intPort > 0 AndAlso mobjInstrument Is Nothing Then
             Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
             Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
@@ -53,6 +52,12 @@ Public Class TrendRunTests
             mobjInstrument = Process.Start(objInfo)
             Assert.True(WaitFor(Function() File.Exists("COM" & intPort), 5000), "the stand-in made no COM" & intPort)
         End If
+    End Sub
+
+    ''' <summary>Opens the trend window (it reads TrendPara.txt from the folder) on a uMainControl
+    ''' linked to the stand-in on COM&lt;intPort&gt;; port 0: no stand-in.</summary>
+    Private Sub OpenWindow(ByVal intPort As Integer, Optional ByVal strArgs As String = "")
+        StartInstrument(intPort, strArgs)
         Dim ctrl As New MainControl.uMainControl
         mfrmHost.Controls.Add(ctrl)   ' replies come back through BeginInvoke
         mfrmHost.Show()
@@ -248,5 +253,45 @@ Public Class TrendRunTests
         Assert.Equal("degC", Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Text)
         Assert.EndsWith("( R )", Find(Of CheckBox)("CheckBox2").Text)
         Assert.Equal(Color.Blue.ToArgb(), Series("ChartAI", 0, 0).LineStyle.Color.ToArgb())
+    End Sub
+    <Fact>
+    Public Sub CopyGrabsTheWindowAndPrintCentresItOnThePage()
+        OpenWindow(0)
+        Click("btnClip")   ' under Mono the clipboard takes it without error (it serves no image to X clients)
+        GetType(Trend.fWndTrend).GetMethod("mGetPrintImage", ANY).Invoke(mWnd, Nothing)
+        ' gdi32's BitBlt (libgdiplus) copies the window: PV1's colour swatch is in the image.
+        Dim bmp As Bitmap = mWnd.bitmapImage
+        Dim intPV1 = Find(Of PictureBox)("PictureBox1").BackColor.ToArgb()
+        Dim intPixels = 0
+        For x = 0 To bmp.Width - 1 Step 2
+            For y = 0 To bmp.Height - 1 Step 2
+                If bmp.GetPixel(x, y).ToArgb() = intPV1 Then intPixels += 1
+            Next
+        Next
+        Assert.InRange(intPixels, 40, 200)
+        Dim colCentre = bmp.GetPixel(bmp.Width \ 2, bmp.Height \ 2)
+        ' The printed page: the image centred on a landscape A4 page at 100 dpi, one page.
+        Using page As New Bitmap(1169, 827), g = Graphics.FromImage(page)
+            g.Clear(Color.Gray)
+            Dim ev As New Printing.PrintPageEventArgs(g, New Rectangle(100, 100, 969, 627), New Rectangle(0, 0, 1169, 827), Nothing)
+            GetType(Trend.fWndTrend).GetMethod("PrintDocument_PrintPage", ANY).Invoke(mWnd, {Nothing, ev})
+            Assert.False(ev.HasMorePages)
+            Assert.Equal(colCentre.ToArgb(), page.GetPixel(1169 \ 2, 827 \ 2).ToArgb())
+            Assert.Equal(Color.Gray.ToArgb(), page.GetPixel(20, 20).ToArgb())
+        End Using
+    End Sub
+    <Fact>
+    Public Sub SelectTrendOpensTheWindowInPlaceOfTheMainWindowAndClosingBringsItBack()
+        StartInstrument(1, "")   ' the port of a new settings file
+        Dim frmMain As New AppExe.fMdiMain
+        frmMain.Show()
+        WaitFor(Function() False, 1500)
+        DirectCast(frmMain.GetType().GetProperty("mnuSelectTrend", ANY).GetValue(frmMain), ToolStripMenuItem).PerformClick()
+        Dim frmTrend = Application.OpenForms.OfType(Of Trend.fWndTrend).Single()
+        Assert.True(WaitFor(Function() frmTrend.Visible AndAlso Not frmMain.Visible, 2000), "main window not hidden")
+        frmTrend.Close()
+        Assert.True(frmMain.Visible)
+        Assert.True(frmTrend.IsDisposed)
+        frmMain.Dispose()
     End Sub
 End Class
