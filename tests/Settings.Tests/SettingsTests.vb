@@ -27,6 +27,10 @@ Public Class SettingsTests
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Directory.CreateDirectory(mstrDir)
+        ' Mono's file dialogs start in the last folder kept in ~/.mono/mwf_config, which other runs
+        ' share and may have removed: here they start in the test's folder.
+        Dim typConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+        If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrDir})
         AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
         mtmrBoxes.Start()
         AddHandler Application.ThreadException, Sub(o, ev) mstrBoxes.Add("EXC " & ev.Exception.ToString())
@@ -187,8 +191,8 @@ Public Class SettingsTests
         Assert.False(Row(4, "ctrlValue01").IsBlindChecked)
     End Sub
 
-    ' Job 4: the Com page's All on ticks every row of the other pages; the Loader Setting menu
-    ' and the page buttons switch pages.
+    ' Job 4: the Com page's All on ticks every row of the other pages; the Loader Setting and Com
+    ' menus switch pages, and a page's own close button does not close it.
     <Fact>
     Public Sub ComPageAllOnSelectsEveryRowAndMenuSwitchesPage()
         StartApp()
@@ -199,6 +203,10 @@ Public Class SettingsTests
         DirectCast(DirectCast(Member(mfrmMain, "mnuFunction"), ToolStripMenuItem).DropDownItems(2), ToolStripMenuItem).PerformClick()
         Assert.True(Page(4).Visible)
         Assert.False(Page(0).Visible)
+        Page(4).Close() ' the close button Mono shows for the page in the menu bar
+        Click(mfrmMain, "mnuComSettings")
+        Assert.True(Page(0).Visible)
+        Assert.False(Page(4).IsDisposed)
     End Sub
 
     ' Job 4: a step temperature typed above the upper limit SLH is held to it, and the step is

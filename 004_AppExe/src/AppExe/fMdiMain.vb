@@ -324,6 +324,9 @@ Public Class fMdiMain
                 If Not gfrmMdiChild(i) Is Nothing Then
                     gfrmMdiChild(i).MdiParent = Me
                     gfrmMdiChild(i).ControlBox = False
+                    ' Mono still puts a maximized child's close button in the menu bar; a page
+                    ' closes only with the main window.
+                    AddHandler gfrmMdiChild(i).FormClosing, Sub(s, ev) ev.Cancel = (ev.CloseReason = CloseReason.UserClosing)
                     gfrmMdiChild(i).MaximizeBox = False
                     gfrmMdiChild(i).MinimizeBox = False
                     ' Each child fills the MDI area, and they are switched only by Hide and Show.
