@@ -28,9 +28,9 @@ Public Class SettingsTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Directory.CreateDirectory(mstrDir)
         ' Mono's file dialogs start in the last folder kept in ~/.mono/mwf_config, which other runs
-        ' share and may have removed: here they start in the test's folder.
+        ' share and may have removed: here they start in the test's output folder.
         Dim typConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
-        If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrDir})
+        If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrBin})
         AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
         mtmrBoxes.Start()
         AddHandler Application.ThreadException, Sub(o, ev) mstrBoxes.Add("EXC " & ev.Exception.ToString())
