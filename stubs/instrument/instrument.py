@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-"""Stand-in for the temperature controller (the instrument) on the RS-232C line.
+"""Stand-in for the instrument (the process controller the program sets up) on the RS-232C line.
 
 It opens a pseudo-terminal pair and makes COM<n> in a working folder a symlink to the
 program's end (Mono opens "COM" & n as a path relative to the working folder), then answers
@@ -32,7 +32,7 @@ def defaults():
         "ON1", "OF1", "ON2", "OF2", "ON3", "OF3", "ON4", "OF4", "PRO", "TSR", "TSP", "RP ",
         "W Z", "EON", " RN", " RM")}
     p.update({"O%dF" % i: "%05d" % i for i in range(1, 8)})
-    p.update({" DP": "00001", "SLH": "02000", "SLL": "-0500", "SV1": "00250", "PAT": "00001",
+    p.update({" DP": "00001", "SLH": "02000", "SLL": "-0500", "SV1": "00250", "PAT": "00001", "PRO": "00001",
               "RPM": "00001", " P1": "00030", " I1": "00120", " D1": "00030", " P2": "00030",
               " I2": "00120", " D2": "00030", " P3": "00030", " I3": "00120", " D3": "00030",
               "CM1": "00000", "  P": "00030", "  I": "00120", "  D": "00030",
@@ -145,7 +145,8 @@ class Instrument:
             return ("A", "") if rest == KEY else ("N", "2")
         if len(rest) != 5 or num(rest) is None or "+" in rest or " " in rest:
             return "N", "2"
-        if c in TEMPS and not (num(self.par["SLL"]) <= num(rest) <= num(self.par["SLH"])):
+        low = num(self.par["SLL"]) - (c == "SSV")  # a step's SLL-1 is its "-" (no temperature)
+        if c in TEMPS and not (low <= num(rest) <= num(self.par["SLH"])):
             return "N", "2"
         if c in (" AT", "AT1", "AT2", "AT3"):
             if num(rest) not in (0, 1):
