@@ -33,12 +33,17 @@ Public Class SettingsTests
         If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrBin})
         AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
         mtmrBoxes.Start()
-        AddHandler Application.ThreadException, Sub(o, ev) mstrBoxes.Add("EXC " & ev.Exception.ToString())
+        AddHandler Application.ThreadException, AddressOf RecordException
+    End Sub
+
+    ' An exception in a handler is kept with the boxes (Mono would otherwise end the program).
+    Private Sub RecordException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        mstrBoxes.Add("EXC " & e.Exception.ToString())
     End Sub
 
     ' Starts the stand-in once, then the program the way My.MyApplication does, and waits for
     ' its start-up read of the maker settings.
-    Private Function StartApp(Optional ByVal strArgs As String = "") As Form
+    Private Function StartApp() As Form
         If mobjInstrument Is Nothing Then
             Dim strRoot As String = mstrBin
             Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
@@ -46,7 +51,7 @@ Public Class SettingsTests
             Loop
             File.Delete("COM1")
             Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
-                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1 " & strArgs)
+                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1")
             objInfo.UseShellExecute = False
             objInfo.RedirectStandardInput = True
             mobjInstrument = Process.Start(objInfo)
@@ -312,6 +317,7 @@ Public Class SettingsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mtmrBoxes.Stop()
+        RemoveHandler Application.ThreadException, AddressOf RecordException
         If mfrmMain IsNot Nothing AndAlso Not mfrmMain.IsDisposed Then
             Main.CtrlEnabled = False
             mfrmMain.Dispose()
