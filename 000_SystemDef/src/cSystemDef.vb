@@ -94,8 +94,8 @@ Namespace SystemDefWrap
             [With] = 1
         End Enum
 
-        ''' <summary>Send/receive status of an item. 0 none or sent (white/yellow), 1 write error (red),
-        ''' 2 read error (lime, the pages' "(G)Read Error"); same numbers as fWndProg.5
+        ''' <summary>Send/receive status of an item. 0 none (white/yellow), 1 write error (red), 2 read
+        ''' error or sent (lime, the pages' "(G)Read Error"); same numbers as fWndProg.5
         ''' SetGrid*CellBackColor and uEditIfControl.SendStatus.</summary>
         Public Enum SEND_STATUS As Integer
             Send_NG = 0            ' returned by uEditIfControl.SendStatus for the default colour
@@ -103,7 +103,6 @@ Namespace SystemDefWrap
             NONE = 0
             NORMAL = 0
             ST_NO_ASSIGNMENT = 0
-            SENDED = 0             ' a program item written: no colour of its own
             OK = 0                 ' doubtful: 0 (like NORMAL in sister forms) or 2 (= Send_OK)
             Login_NG = 1           ' red
             ERR_SET = 1
@@ -115,6 +114,7 @@ Namespace SystemDefWrap
             ERROR_GET = 2
             GETERROR = 2
             RECEIVE_ERROR = 2
+            SENDED = 2             ' a program item written
         End Enum
 
         ''' <summary>Lamp state (no numeric evidence except LAMP_OFF being the designer default).</summary>

@@ -88,7 +88,7 @@ Public Class TransferTests
         Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
         Assert.Equal(Drawing.Color.Red, Member(row(2), "chkSelect").BackColor)
         Assert.Equal(Drawing.Color.Red, PageButton(3).BackColor)
-        Assert.Equal(Drawing.Color.White, grid.Rows(1).Cells(0).Style.BackColor) ' written, no longer selected
+        Assert.Equal(Drawing.Color.Lime, grid.Rows(1).Cells(0).Style.BackColor) ' written (SENDED)
 
         ' A Read gives back what was written.
         row(1).IsNumericValue = 0D
