@@ -269,14 +269,16 @@ Partial Public Class fWndTrend
                 SetTimeAxis()
 
                 'グラフの縦軸をリセットする
+                ' Equal min and max in the settings means the axis scales automatically (as in
+                ' SetDisplayParameter).
                 Min = CDbl(gTrendSetting.dblYLeftMin)
                 Max = CDbl(gTrendSetting.dblYLeftMax)
-                Me.ChartAI.ChartArea.AxisY.SetMinMax(Min, Max)
+                If Min <> Max Then Me.ChartAI.ChartArea.AxisY.SetMinMax(Min, Max) Else Me.ChartAI.ChartArea.AxisY.AutoMin = True : Me.ChartAI.ChartArea.AxisY.AutoMax = True
                 Call SetAIYAxisUnitMajor(mTrendMemo.YAXIS.AXISLEFT)
 
                 Min = CDbl(gTrendSetting.dblYRightMin)
                 Max = CDbl(gTrendSetting.dblYRightMax)
-                Me.ChartAI.ChartArea.AxisY2.SetMinMax(Min, Max)
+                If Min <> Max Then Me.ChartAI.ChartArea.AxisY2.SetMinMax(Min, Max) Else Me.ChartAI.ChartArea.AxisY2.AutoMin = True : Me.ChartAI.ChartArea.AxisY2.AutoMax = True
                 Call SetAIYAxisUnitMajor(mTrendMemo.YAXIS.AXISRIGHT)
 
                 ' 調整軸之間距

@@ -294,4 +294,13 @@ Public Class TrendRunTests
         Assert.True(frmTrend.IsDisposed)
         frmMain.Dispose()
     End Sub
+    <Fact>
+    Public Sub UndoKeepsAnAutomaticAxisOpen()
+        OpenWindow(0)
+        mdicSet.Add("nudLeftMin", 0) : mdicSet.Add("nudLeftMax", 0)   ' equal: the left axis scales itself
+        Click("btnSet")
+        Click("btnUndo")
+        Dim axY = Find(Of C1Chart)("ChartAI").ChartArea.AxisY
+        Assert.True(axY.Max > axY.Min, "left axis " & axY.Min & ".." & axY.Max)
+    End Sub
 End Class
