@@ -27,14 +27,23 @@ Public Class SettingsTests
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Directory.CreateDirectory(mstrDir)
+        ' Mono's file dialogs start in the last folder kept in ~/.mono/mwf_config, which other runs
+        ' share and may have removed: here they start in the test's output folder.
+        Dim typConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+        If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrBin})
         AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
         mtmrBoxes.Start()
-        AddHandler Application.ThreadException, Sub(o, ev) mstrBoxes.Add("EXC " & ev.Exception.ToString())
+        AddHandler Application.ThreadException, AddressOf RecordException
+    End Sub
+
+    ' An exception in a handler is kept with the boxes (Mono would otherwise end the program).
+    Private Sub RecordException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        mstrBoxes.Add("EXC " & e.Exception.ToString())
     End Sub
 
     ' Starts the stand-in once, then the program the way My.MyApplication does, and waits for
     ' its start-up read of the maker settings.
-    Private Function StartApp(Optional ByVal strArgs As String = "") As Form
+    Private Function StartApp() As Form
         If mobjInstrument Is Nothing Then
             Dim strRoot As String = mstrBin
             Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
@@ -42,7 +51,7 @@ Public Class SettingsTests
             Loop
             File.Delete("COM1")
             Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
-                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1 " & strArgs)
+                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1")
             objInfo.UseShellExecute = False
             objInfo.RedirectStandardInput = True
             mobjInstrument = Process.Start(objInfo)
@@ -187,8 +196,8 @@ Public Class SettingsTests
         Assert.False(Row(4, "ctrlValue01").IsBlindChecked)
     End Sub
 
-    ' Job 4: the Com page's All on ticks every row of the other pages; the Loader Setting menu
-    ' and the page buttons switch pages.
+    ' Job 4: the Com page's All on ticks every row of the other pages; the Loader Setting and Com
+    ' menus switch pages, and a page's own close button does not close it.
     <Fact>
     Public Sub ComPageAllOnSelectsEveryRowAndMenuSwitchesPage()
         StartApp()
@@ -199,6 +208,10 @@ Public Class SettingsTests
         DirectCast(DirectCast(Member(mfrmMain, "mnuFunction"), ToolStripMenuItem).DropDownItems(2), ToolStripMenuItem).PerformClick()
         Assert.True(Page(4).Visible)
         Assert.False(Page(0).Visible)
+        Page(4).Close() ' the close button Mono shows for the page in the menu bar
+        Click(mfrmMain, "mnuComSettings")
+        Assert.True(Page(0).Visible)
+        Assert.False(Page(4).IsDisposed)
     End Sub
 
     ' Job 4: a step temperature typed above the upper limit SLH is held to it, and the step is
@@ -304,6 +317,7 @@ Public Class SettingsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mtmrBoxes.Stop()
+        RemoveHandler Application.ThreadException, AddressOf RecordException
         If mfrmMain IsNot Nothing AndAlso Not mfrmMain.IsDisposed Then
             Main.CtrlEnabled = False
             mfrmMain.Dispose()
