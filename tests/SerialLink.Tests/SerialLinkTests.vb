@@ -11,28 +11,29 @@ Imports SystemDef.SystemDefWrap
 Public Class SerialLinkTests
     Implements IDisposable
 
-    Private Const ANY As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+    Private Const ANY As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
     Private mobjInstrument As Process
     Private ReadOnly mfrmHost As New Form
     Private mfrmMain As Form
     Private ReadOnly mtmrBoxes As New Timer With {.Interval = 100}
     Public ReadOnly mstrBoxes As New List(Of String) ' "title: text" of each message box answered
 
-    ' Starts the stand-in with COM<intPort> in the working folder and waits for the link.
-    Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
-        Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(strDir, "App.slnx"))
-            strDir = Path.GetDirectoryName(strDir.TrimEnd("/"c, "\"c))
+    ' Starts the stand-in with COM<intPort> in strDir and waits for the link.
+    Public Shared Function StartInstrument(ByVal strDir As String, ByVal intPort As Integer, ByVal strArgs As String) As Process
+        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
+            strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
         Loop
         Dim objInfo As New ProcessStartInfo("python3", _
-            """" & Path.Combine(strDir, "stubs", "instrument", "instrument.py") & """ --stdin --dir """ & _
-            Environment.CurrentDirectory & """ --port " & intPort & " " & strArgs)
-        File.Delete("COM" & intPort) ' a link left by an aborted run
+            """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & """ --stdin --dir """ & _
+            strDir & """ --port " & intPort & " " & strArgs)
+        File.Delete(Path.Combine(strDir, "COM" & intPort)) ' a link left by an aborted run
         objInfo.UseShellExecute = False
         objInfo.RedirectStandardInput = True
-        mobjInstrument = Process.Start(objInfo)
-        Assert.True(WaitFor(Function() File.Exists("COM" & intPort), 5000), "the stand-in made no COM" & intPort)
-    End Sub
+        Dim objProcess As Process = Process.Start(objInfo)
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(strDir, "COM" & intPort)), 5000), "the stand-in made no COM" & intPort)
+        Return objProcess
+    End Function
 
     Private Shared Function Settings(ByVal intPort As Integer, ByVal intAddr As Integer, ByVal intBcc As Integer) As cSystemDef.COM_SETTINGS
         Dim udt As cSystemDef.COM_SETTINGS
@@ -52,7 +53,7 @@ Public Class SerialLinkTests
     ' Starts the stand-in and opens a bare uRs232cControl at address 1 on its port.
     Private Function OpenLink(ByVal intPort As Integer, ByVal strArgs As String, ByVal intBcc As Integer, _
                               Optional ByVal intTimeOut As Integer = 1000) As Rs232cControl.uRs232cControl
-        StartInstrument(intPort, strArgs)
+        mobjInstrument = StartInstrument(Environment.CurrentDirectory, intPort, strArgs)
         Dim ctrl As Rs232cControl.uRs232cControl = Host(New Rs232cControl.uRs232cControl)
         Dim udt As cSystemDef.COM_SETTINGS = Settings(intPort, 1, intBcc)
         udt.intTimeOut = intTimeOut
@@ -64,7 +65,7 @@ Public Class SerialLinkTests
 
     ' Starts the stand-in and gives a uMainControl set to address 1 (with BCC) on its port.
     Private Function OpenMain(ByVal intPort As Integer, ByVal strArgs As String) As MainControl.uMainControl
-        StartInstrument(intPort, strArgs)
+        mobjInstrument = StartInstrument(Environment.CurrentDirectory, intPort, strArgs)
         Dim ctrl As MainControl.uMainControl = Host(New MainControl.uMainControl)
         ctrl.ComSettings = Settings(intPort, 1, 1)
         Return ctrl
@@ -73,7 +74,7 @@ Public Class SerialLinkTests
     ' Starts the stand-in on COM1 (the port of a new settings file) and the program the way
     ' My.MyApplication does, and waits for its start-up read. Message boxes are answered as they come.
     Public Function StartApp(ByVal strArgs As String) As Form
-        StartInstrument(1, strArgs)
+        mobjInstrument = StartInstrument(Environment.CurrentDirectory, 1, strArgs)
         Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
         Dim app As Object = Activator.CreateInstance(appType, True)
         appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
@@ -113,11 +114,22 @@ Public Class SerialLinkTests
         Return lbl.Text
     End Function
 
-    ' A form's control (WithEvents fields are properties) or private field.
+    ' A control (WithEvents fields are properties) or field of an object, or of the module mMemo.
     Public Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
-        Dim prop As Reflection.PropertyInfo = obj.GetType().GetProperty(strName, ANY)
+        Dim typ As Type = If(obj Is Nothing, GetType(AppExe.fMdiMain).Assembly.GetType("AppExe.mMemo"), obj.GetType())
+        Dim prop As Reflection.PropertyInfo = typ.GetProperty(strName, ANY)
         If prop IsNot Nothing Then Return prop.GetValue(obj)
-        Return obj.GetType().GetField(strName, ANY).GetValue(obj)
+        Return typ.GetField(strName, ANY).GetValue(obj)
+    End Function
+
+    ' Every control below ctl.
+    Public Shared Iterator Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
+        For Each c As Control In ctl.Controls
+            Yield c
+            For Each d As Control In AllControls(c)
+                Yield d
+            Next
+        Next
     End Function
 
     ' WinForms timers need a message loop: pump it while waiting.
@@ -134,7 +146,7 @@ Public Class SerialLinkTests
     <Fact>
     Public Sub StandInPortIsListed()
         Dim clsSysDef As New cSystemDef
-        StartInstrument(40, "")
+        mobjInstrument = StartInstrument(Environment.CurrentDirectory, 40, "")
         Assert.Equal(1, clsSysDef.CheckCommNo(40))
         StopInstrument()
         Assert.Equal(0, clsSysDef.CheckCommNo(40))

@@ -4,6 +4,8 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Threading
 
+Imports SerialLink.Tests.SerialLinkTests
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The settings jobs, each from the program's start (My.MyApplication, English UI) with the
@@ -44,19 +46,7 @@ Public Class SettingsTests
     ' Starts the stand-in once, then the program the way My.MyApplication does, and waits for
     ' its start-up read of the maker settings.
     Private Function StartApp() As Form
-        If mobjInstrument Is Nothing Then
-            Dim strRoot As String = mstrBin
-            Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
-                strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
-            Loop
-            File.Delete("COM1")
-            Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
-                """ --stdin --dir """ & Environment.CurrentDirectory & """ --port 1")
-            objInfo.UseShellExecute = False
-            objInfo.RedirectStandardInput = True
-            mobjInstrument = Process.Start(objInfo)
-            Assert.True(WaitFor(Function() File.Exists("COM1"), 5000), "the stand-in made no COM1")
-        End If
+        If mobjInstrument Is Nothing Then mobjInstrument = StartInstrument(Environment.CurrentDirectory, 1, "")
         Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
         Dim app As Object = Activator.CreateInstance(appType, True)
         appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
@@ -107,36 +97,11 @@ Public Class SettingsTests
         Next
     End Sub
 
-    Private Shared Iterator Function AllControls(ByVal ctl As Control) As IEnumerable(Of Control)
-        For Each c As Control In ctl.Controls
-            Yield c
-            For Each d As Control In AllControls(c)
-                Yield d
-            Next
-        Next
-    End Function
-
     Private Shared Sub Click(ByVal obj As Object, ByVal strName As String)
         Dim item As Object = Member(obj, strName)
         If TypeOf item Is ToolStripItem Then DirectCast(item, ToolStripItem).PerformClick() Else DirectCast(item, Button).PerformClick()
         Application.DoEvents()
     End Sub
-
-    ' A control (WithEvents fields are properties) or field of an object, or of the module mMemo.
-    Private Shared Function Member(ByVal obj As Object, ByVal strName As String) As Object
-        Dim typ As Type = If(obj Is Nothing, GetType(AppExe.fMdiMain).Assembly.GetType("AppExe.mMemo"), obj.GetType())
-        Dim prop As PropertyInfo = typ.GetProperty(strName, ANY)
-        If prop IsNot Nothing Then Return prop.GetValue(obj)
-        Return typ.GetField(strName, ANY).GetValue(obj)
-    End Function
-
-    ' WinForms timers need a message loop: pump it while waiting.
-    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
-        Return SpinWait.SpinUntil(Function()
-                                      Application.DoEvents()
-                                      Return fnDone()
-                                  End Function, intMs)
-    End Function
 
     ' Jobs 1 and 2: Save As writes each row's value, blind and select flag, the decimal point and
     ' the model line; Open reads it back after the pages were reset (a value below the reset

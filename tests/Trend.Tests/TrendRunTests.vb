@@ -4,6 +4,9 @@ Imports System.Reflection
 Imports C1.Win.C1Chart
 Imports SystemDef.SystemDefWrap
 
+Imports SerialLink.Tests
+Imports SerialLink.Tests.SerialLinkTests
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>The trend window's jobs against the instrument stand-in (stubs/instrument/instrument.py)
@@ -40,18 +43,7 @@ Public Class TrendRunTests
 
     ''' <summary>Starts the stand-in with strArgs on COM&lt;intPort&gt; in the test's folder (once).</summary>
     Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
-        If intPort > 0 AndAlso mobjInstrument Is Nothing Then
-            Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-            Do Until File.Exists(Path.Combine(strRoot, "App.slnx"))
-                strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c, "\"c))
-            Loop
-            Dim objInfo As New ProcessStartInfo("python3", """" & Path.Combine(strRoot, "stubs", "instrument", "instrument.py") & _
-                """ --stdin --dir """ & mstrDir & """ --port " & intPort & " " & strArgs)
-            objInfo.UseShellExecute = False
-            objInfo.RedirectStandardInput = True
-            mobjInstrument = Process.Start(objInfo)
-            Assert.True(WaitFor(Function() File.Exists("COM" & intPort), 5000), "the stand-in made no COM" & intPort)
-        End If
+        If intPort > 0 AndAlso mobjInstrument Is Nothing Then mobjInstrument = SerialLinkTests.StartInstrument(mstrDir, intPort, strArgs)
     End Sub
 
     ''' <summary>Opens the trend window (it reads TrendPara.txt from the folder) on a uMainControl
@@ -79,7 +71,7 @@ Public Class TrendRunTests
     Private ReadOnly mdicSet As New Dictionary(Of String, Object)
     Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-            Dim ctls = All(frm).ToList()
+            Dim ctls = AllControls(frm).ToList()
             For Each ctl In ctls.Where(Function(c) mdicSet.ContainsKey(c.Name))
                 If TypeOf ctl Is NumericUpDown Then
                     DirectCast(ctl, NumericUpDown).Value = mdicSet(ctl.Name)
@@ -98,25 +90,6 @@ Public Class TrendRunTests
             If btn IsNot Nothing Then btn.PerformClick() Else frm.Close()
         Next
     End Sub
-
-    Private Shared Iterator Function All(ByVal ctl As Control) As IEnumerable(Of Control)
-        For Each c As Control In ctl.Controls
-            Yield c
-            For Each d In All(c)
-                Yield d
-            Next
-        Next
-    End Function
-
-    Private Shared Function WaitFor(ByVal fnDone As Func(Of Boolean), ByVal intMs As Integer) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until fnDone()
-            If sw.ElapsedMilliseconds > intMs Then Return False
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-        Return True
-    End Function
 
     Private Function Find(Of T As Control)(ByVal strName As String) As T
         Return DirectCast(mWnd.Controls.Find(strName, True)(0), T)
