@@ -16,7 +16,6 @@ Namespace SystemDefWrap
     ''' Compared there with TransToTrendInfo.intOsLanguage, whose Japanese value is 0.</summary>
     Public Enum OS_LANGUAGE As Integer
         OS_LANG_JPN = 0
-        OS_LANG_ENG = 1        ' not used by callers (optional)
     End Enum
 
     ''' <summary>intSet argument of AppExe.cLimitParam.GetLimitParam (callers pass literals 2, 3, 4).</summary>
@@ -103,7 +102,7 @@ Namespace SystemDefWrap
             NONE = 0
             NORMAL = 0
             ST_NO_ASSIGNMENT = 0
-            OK = 0                 ' doubtful: 0 (like NORMAL in sister forms) or 2 (= Send_OK)
+            OK = 0
             Login_NG = 1           ' red
             ERR_SET = 1
             ERROR_SET = 1
@@ -132,7 +131,6 @@ Namespace SystemDefWrap
         ''' <summary>Second argument of SetLimitMessageState (uEditIfControl.LimitMessage: 1 shows the range dialog).</summary>
         Public Enum LIMIT_MESSAGE As Integer
             NON_MESSAGE = 0
-            MESSAGE_BOX = 1        ' not used through SystemDef (optional)
         End Enum
 
         ''' <summary>Type of AppExe.mMemo.gintWorkType; no member is used.</summary>
@@ -159,7 +157,7 @@ Namespace SystemDefWrap
         Public Structure LIMIT_PARAM
             Public decMax As Decimal
             Public decMin As Decimal
-            Public decIncriment As Decimal     ' (sic)
+            Public decIncriment As Decimal
             Public intDecimalPlaces As Integer
         End Structure
 
@@ -220,9 +218,6 @@ Namespace SystemDefWrap
             Public intTrendAutoSaveInterval As Integer ' minutes
         End Structure
 
-        Public Sub New()
-        End Sub
-
         ''' <summary>Steps per pattern for a given pattern count; must give 16 for 6 (96 steps in all).</summary>
         Public Function GetStepNumOfOnePattern(ByVal intPatternNum As Integer) As Integer
             If intPatternNum < 1 Then Return 0
@@ -230,7 +225,7 @@ Namespace SystemDefWrap
         End Function
 
         ''' <summary>Flag -> check box. 0 (NO_SEL_FLG, hidden) gives True, 1 gives False; this is the
-        ''' mapping that keeps read/write and save/load round trips stable (see systemdef.md §5).</summary>
+        ''' mapping that keeps read/write and save/load round trips stable.</summary>
         Public Function ConvBoolean(ByVal intValue As Integer) As Boolean
             Return (intValue = NO_SEL_FLG)
         End Function
@@ -254,7 +249,6 @@ Namespace SystemDefWrap
 
         ''' <summary>Number at the end of a control name: "ctrlValue03" -> 3 (-1 if none).</summary>
         Public Function IsContorlNo(ByVal strName As String) As Integer
-            If strName Is Nothing OrElse strName.Length < 2 Then Return -1
             Dim strNo As String = strName.Substring(strName.Length - 2)
             Dim intNo As Integer
             If Integer.TryParse(strNo, intNo) Then Return intNo
@@ -276,11 +270,8 @@ Namespace SystemDefWrap
         ''' EditIfControl.uEditIfControl()). Typed as IEnumerable and done by reflection because
         ''' SystemDef cannot reference EditIfControl (EditIfControl references SystemDef).</summary>
         Public Sub SetLimitMessageState(ByVal ctrlValue As System.Collections.IEnumerable, ByVal intSW As Integer)
-            If ctrlValue Is Nothing Then Exit Sub
             For Each objCtrl As Object In ctrlValue
-                If objCtrl Is Nothing Then Continue For
-                Dim prop As System.Reflection.PropertyInfo = objCtrl.GetType().GetProperty("LimitMessage")
-                If prop IsNot Nothing AndAlso prop.CanWrite Then prop.SetValue(objCtrl, intSW, Nothing)
+                objCtrl.GetType().GetProperty("LimitMessage").SetValue(objCtrl, intSW, Nothing)
             Next
         End Sub
 

@@ -273,12 +273,22 @@ Partial Public Class fWndTrend
                 ' SetDisplayParameter).
                 Min = CDbl(gTrendSetting.dblYLeftMin)
                 Max = CDbl(gTrendSetting.dblYLeftMax)
-                If Min <> Max Then Me.ChartAI.ChartArea.AxisY.SetMinMax(Min, Max) Else Me.ChartAI.ChartArea.AxisY.AutoMin = True : Me.ChartAI.ChartArea.AxisY.AutoMax = True
+                If Min <> Max Then
+                    Me.ChartAI.ChartArea.AxisY.SetMinMax(Min, Max)
+                Else
+                    Me.ChartAI.ChartArea.AxisY.AutoMin = True
+                    Me.ChartAI.ChartArea.AxisY.AutoMax = True
+                End If
                 Call SetAIYAxisUnitMajor(mTrendMemo.YAXIS.AXISLEFT)
 
                 Min = CDbl(gTrendSetting.dblYRightMin)
                 Max = CDbl(gTrendSetting.dblYRightMax)
-                If Min <> Max Then Me.ChartAI.ChartArea.AxisY2.SetMinMax(Min, Max) Else Me.ChartAI.ChartArea.AxisY2.AutoMin = True : Me.ChartAI.ChartArea.AxisY2.AutoMax = True
+                If Min <> Max Then
+                    Me.ChartAI.ChartArea.AxisY2.SetMinMax(Min, Max)
+                Else
+                    Me.ChartAI.ChartArea.AxisY2.AutoMin = True
+                    Me.ChartAI.ChartArea.AxisY2.AutoMax = True
+                End If
                 Call SetAIYAxisUnitMajor(mTrendMemo.YAXIS.AXISRIGHT)
 
                 ' 調整軸之間距

@@ -352,7 +352,7 @@ Partial Public Class fWndTrend
 
     Private Sub cboXInterval_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboXInterval.SelectedIndexChanged
         mTrendMemo.gTrendSetting.intXRangeIdx = cboXInterval.SelectedIndex
-        mChangeGraph(GRAPH_TYPE_IDX.INTERVAL)
+        mChangeGraph(AI_YAXIS_MAJORNUM)
     End Sub
 
     Private Sub dteDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dteDate.ValueChanged
@@ -385,7 +385,7 @@ Partial Public Class fWndTrend
             ' start time was actually set.
             If mdteGraphStartTime <> System.DateTime.MinValue Then
                 mdteGraphStartTime = Nothing
-                mChangeGraph(GRAPH_TYPE_IDX.INTERVAL)
+                mChangeGraph(AI_YAXIS_MAJORNUM)
             End If
         End If
 
@@ -648,7 +648,7 @@ Partial Public Class fWndTrend
         mTrendMemo.gTrendInfo.dteTrendStart = CDate(Format(Now, "yyyy/MM/dd HH:mm:ss"))
         blnSaveFile = False
         ' Slots 0 to 15 are the AI channels and 16 to 22 the DO channels (mGetTrendSendParameter).
-        For i As Integer = 0 To Math.Min(udtTrendInfo.Length, 23) - 1
+        For i As Integer = 0 To udtTrendInfo.Length - 1
             If i < 16 Then
                 mTrendMemo.gTrendInfo.AIData(i).strType = udtTrendInfo(i).strType
                 mTrendMemo.gTrendInfo.AIData(i).intchValDP = udtTrendInfo(i).intValDP

@@ -2,7 +2,7 @@
 ' had here. It does a chart's work plainly: paints the plot area, axes, value labels, time labels
 ' and each visible series as a line (broken at the Hole value, with the pen the DrawDataSeries
 ' handler leaves), and does the configured mouse actions (Scale, Translate), updating the axes
-' before it raises MouseUp. Only the members 005_Trend calls (shared/notes/trend.md §2).
+' before it raises MouseUp. Only the members 005_Trend calls.
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 
@@ -71,9 +71,9 @@ Namespace C1.Win.C1Chart
             Dim a = ChartArea, fh = Font.Height
             Dim l = a.Location.X + a.Margins.Left + LabelWidth(a.AxisY) + TitleBand(a.AxisY) + 2
             Dim r = a.Location.X + a.Size.Width - a.Margins.Right - LabelWidth(a.AxisY2) - TitleBand(a.AxisY2) - 2
-            Dim t = a.Location.Y + a.Margins.Top + fh \ 2 + 1
+            Dim t = a.Location.Y + fh \ 2 + 1
             Dim xLines = If(a.AxisX.Text <> "", 1 + a.AxisX.Text.Split(ControlChars.Lf).Length, 1)
-            Dim b = a.Location.Y + a.Size.Height - a.Margins.Bottom - xLines * fh - 4
+            Dim b = a.Location.Y + a.Size.Height - xLines * fh - 4
             Return New RectangleF(l, t, Math.Max(1, r - l), Math.Max(1, b - t))
         End Function
 
@@ -171,7 +171,7 @@ Namespace C1.Win.C1Chart
             Dim n = Math.Min(xs.Length, ys.Length)
             If n = 0 Then Return
             Dim penDefault As New Pen(sr.LineStyle.Color, Math.Max(1, sr.LineStyle.Thickness))
-            Dim e As New DrawDataSeriesEventArgs(g, s, penDefault)
+            Dim e As New DrawDataSeriesEventArgs(s, penDefault)
             RaiseEvent DrawDataSeries(Me, e)
             Dim pen = If(e.Pen, penDefault)
             If pen IsNot penDefault Then penDefault.Dispose()

@@ -1,5 +1,5 @@
 ' Stand-in for the data and axis model of C1.Win.C1Chart, a commercial WinForms chart library
-' that cannot be had here. Only the members 005_Trend calls (shared/notes/trend.md §2.1):
+' that cannot be had here. Only the members 005_Trend calls:
 ' chart groups holding series of Double X/Y arrays, axes with auto ranges computed from the
 ' data, value labels measured with the chart's font, plot area, margins and mouse actions.
 Imports System.Collections.ObjectModel
@@ -50,7 +50,7 @@ Namespace C1.Win.C1Chart
     ''' <summary>Extra pixel insets of the plot inside the chart area.</summary>
     Public Class Margin
         Friend Chart As C1Chart
-        Private mL, mR, mT, mB As Integer
+        Private mL, mR As Integer
         Public Property Left As Integer
             Get
                 Return mL
@@ -65,22 +65,6 @@ Namespace C1.Win.C1Chart
             End Get
             Set(v As Integer)
                 mR = v : Chart?.Changed()
-            End Set
-        End Property
-        Public Property Top As Integer
-            Get
-                Return mT
-            End Get
-            Set(v As Integer)
-                mT = v : Chart?.Changed()
-            End Set
-        End Property
-        Public Property Bottom As Integer
-            Get
-                Return mB
-            End Get
-            Set(v As Integer)
-                mB = v : Chart?.Changed()
             End Set
         End Property
     End Class
@@ -420,11 +404,10 @@ Namespace C1.Win.C1Chart
     ''' <summary>Raised before a series is drawn; the line is drawn with Pen as the handler leaves it.</summary>
     Public Class DrawDataSeriesEventArgs
         Inherits EventArgs
-        Public ReadOnly Property GroupIndex As Integer
         Public ReadOnly Property SeriesIndex As Integer
         Public Property Pen As Pen
-        Friend Sub New(g As Integer, s As Integer, p As Pen)
-            GroupIndex = g : SeriesIndex = s : Pen = p
+        Friend Sub New(s As Integer, p As Pen)
+            SeriesIndex = s : Pen = p
         End Sub
     End Class
 

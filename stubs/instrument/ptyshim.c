@@ -1,7 +1,7 @@
 /* Stand-in part of the serial line: an LD_PRELOAD shim for Mono's SerialPort on a pseudo-terminal.
    A pty refuses the modem-control ioctls (TIOCMGET/SET/BIS/BIC: ENOTTY) that SerialPort.Open()
    always issues; this makes them succeed there, with no modem lines set.
-   Built by tests/SerialLink.Tests (gcc -shared -fPIC -o ptyshim.so ptyshim.c -ldl). */
+   Built by instrument.targets beside it (gcc -shared -fPIC -o ptyshim.so ptyshim.c -ldl). */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <errno.h>

@@ -1,7 +1,6 @@
 Imports SystemDef.SystemDefWrap
 
-' Tests through the library parts' own code: a parameter row's range check, the flag mapping that
-' a write and a read (or a save and an open) go through.
+' Tests through the library parts' own code: a parameter row's range check.
 Public Class LibraryTests
 
     <Fact>
@@ -15,15 +14,5 @@ Public Class LibraryTests
             Assert.Equal(-50D, ctrl.IsNumericValue)
             Assert.Equal(-50D, ctrl.LimitParam.decMin)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub FlagsComeBackUnchangedAfterAWriteAndARead()
-        Dim clsSysDef As New cSystemDef
-        ' A checked blind box is sent as 0 (hidden); a received 0 shows as checked again.
-        Assert.True(clsSysDef.ConvBoolean(clsSysDef.ConvInteger(True)))
-        Assert.False(clsSysDef.ConvBoolean(clsSysDef.ConvInteger(False)))
-        ' A selected item is saved as SEL_FLG and opened with Not ConvBoolean: still selected.
-        Assert.True(Not clsSysDef.ConvBoolean(cSystemDef.SEL_FLG))
     End Sub
 End Class

@@ -1,107 +1,20 @@
-Imports System.Diagnostics
-Imports System.Globalization
 Imports System.IO
-Imports System.Reflection
-Imports System.Threading
 
-Imports SerialLink.Tests.SerialLinkTests
+Imports SerialLink.Tests
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The settings jobs, each from the program's start (My.MyApplication, English UI) with the
-' instrument stand-in (stubs/instrument/instrument.py) on COM1 in the working folder: save and
-' open, initialise, page editing, help viewer, manual, exit. Message boxes are answered with their
-' first button (OK / Yes); a file dialog is given mstrFileAnswer.
+' instrument stand-in on COM1 in the working folder: save and open, initialise, page editing, help
+' viewer, manual, exit. Message boxes are answered with OK / Yes; a file dialog is given
+' mstrFileAnswer.
 Public Class SettingsTests
-    Implements IDisposable
-
-    Private Const ANY As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
-    Private mobjInstrument As Process
-    Private mfrmMain As Form
-    Private ReadOnly mtmrBoxes As New Windows.Forms.Timer With {.Interval = 100}
-    Private ReadOnly mstrBoxes As New List(Of String)
-    Private mstrFileAnswer As String
-    Private mintMakerReads As Integer
-    Private ReadOnly mstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "settings-tests-" & Process.GetCurrentProcess().Id)
-
-    Public Sub New()
-        Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
-        Directory.CreateDirectory(mstrDir)
-        ' Mono's file dialogs start in the last folder kept in ~/.mono/mwf_config, which other runs
-        ' share and may have removed: here they start in the test's output folder.
-        Dim typConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
-        If typConfig IsNot Nothing Then typConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", mstrBin})
-        AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
-        mtmrBoxes.Start()
-        AddHandler Application.ThreadException, AddressOf RecordException
-    End Sub
-
-    ' An exception in a handler is kept with the boxes (Mono would otherwise end the program).
-    Private Sub RecordException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
-        mstrBoxes.Add("EXC " & e.Exception.ToString())
-    End Sub
-
-    ' Starts the stand-in once, then the program the way My.MyApplication does, and waits for
-    ' its start-up read of the maker settings.
-    Private Function StartApp() As Form
-        If mobjInstrument Is Nothing Then mobjInstrument = StartInstrument(Environment.CurrentDirectory, 1, "")
-        Dim appType As Type = GetType(AppExe.fMdiMain).Assembly.GetType("My.MyApplication", True)
-        Dim app As Object = Activator.CreateInstance(appType, True)
-        appType.GetMethod("OnCreateMainForm", ANY).Invoke(app, Nothing)
-        mfrmMain = DirectCast(appType.GetProperty("MainForm", ANY).GetValue(app), Form)
-        ' App.xml is named after the running executable, here the test host; the test's own one
-        ' names the help and manual files beside App.exe, as an exit writes them.
-        Dim strXml As String = Path.Combine(mstrDir, "App.xml")
-        If Not File.Exists(strXml) Then File.WriteAllText(strXml, "<Applicateion><APPLICATION><FILE><HELP_TIF>" & _
-            Path.Combine(mstrBin, "user_m_e.tif") & "</HELP_TIF><MANUAL_FILE>" & Path.Combine(mstrBin, "WelveDorManual_e.pdf") & _
-            "</MANUAL_FILE></FILE></APPLICATION></Applicateion>")
-        DirectCast(Member(Nothing, "gclsXml"), AppExe.cXml).FileName = strXml
-        mintMakerReads = 0
-        AddHandler Main.OnReadMakerSettingComplete, Sub(c, d) mintMakerReads += 1
-        mfrmMain.Show()
-        Assert.True(WaitFor(Function() mintMakerReads > 0, 10000), "no maker settings read at start: " & String.Join("|", mstrBoxes))
-        Assert.Empty(mstrBoxes)
-        Return mfrmMain
-    End Function
-
-    Private ReadOnly Property Main As MainControl.uMainControl
-        Get
-            Return Member(mfrmMain, "ctrlMain")
-        End Get
-    End Property
-
-    Private Function Page(ByVal intNo As Integer) As Form
-        Return mfrmMain.MdiChildren(intNo)
-    End Function
+    Inherits AppHarness
 
     ' A row (uEditIfControl) of a page.
     Private Function Row(ByVal intPage As Integer, ByVal strName As String) As EditIfControl.uEditIfControl
         Return Member(Page(intPage), strName)
     End Function
-
-    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each frmBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-            Dim ctls As Control() = AllControls(frmBox).ToArray()
-            Dim cboName As ComboBox = ctls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
-            If cboName IsNot Nothing Then ' a file dialog
-                cboName.Text = mstrFileAnswer
-                ctls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
-                Continue For
-            End If
-            Dim fldText As FieldInfo = frmBox.GetType().GetField("msgbox_text", ANY) ' Mono's message box draws its text
-            mstrBoxes.Add(frmBox.Text & ": " & If(fldText Is Nothing, "", fldText.GetValue(frmBox)))
-            Dim btn As Button = ctls.OfType(Of Button).FirstOrDefault()
-            If btn IsNot Nothing Then btn.PerformClick() Else frmBox.Close()
-        Next
-    End Sub
-
-    Private Shared Sub Click(ByVal obj As Object, ByVal strName As String)
-        Dim item As Object = Member(obj, strName)
-        If TypeOf item Is ToolStripItem Then DirectCast(item, ToolStripItem).PerformClick() Else DirectCast(item, Button).PerformClick()
-        Application.DoEvents()
-    End Sub
 
     ' Jobs 1 and 2: Save As writes each row's value, blind and select flag, the decimal point and
     ' the model line; Open reads it back after the pages were reset (a value below the reset
@@ -280,20 +193,10 @@ Public Class SettingsTests
         Next
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mtmrBoxes.Stop()
-        RemoveHandler Application.ThreadException, AddressOf RecordException
-        If mfrmMain IsNot Nothing AndAlso Not mfrmMain.IsDisposed Then
-            Main.CtrlEnabled = False
-            mfrmMain.Dispose()
-        End If
+    Public Overrides Sub Dispose()
         Dim dlg As Form = Member(Nothing, "gdlgHelp")
         If dlg IsNot Nothing Then dlg.Hide()
-        If mobjInstrument IsNot Nothing Then
-            mobjInstrument.StandardInput.Close()
-            If Not mobjInstrument.WaitForExit(3000) Then mobjInstrument.Kill()
-        End If
-        Directory.Delete(mstrDir, True)
+        MyBase.Dispose()
     End Sub
 
 End Class

@@ -1,25 +1,12 @@
-Imports SerialLink.Tests.SerialLinkTests
+Imports SerialLink.Tests
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The transfer jobs from the program's start against the instrument stand-in: toolbar Read and
-' Write, left-panel Run start / Run stop / Cancel, toolbar auto-tuning. SerialLinkTests starts the
-' stand-in on COM1 and the program, and answers each message box with its first button (OK, Yes).
+' Write, left-panel Run start / Run stop / Cancel, toolbar auto-tuning. The harness starts the
+' stand-in on COM1 and the program, and answers each message box with OK or Yes.
 Public Class TransferTests
-    Implements IDisposable
-
-    Private ReadOnly mobjApp As New SerialLink.Tests.SerialLinkTests
-    Private mfrmMain As Form
-
-    Private ReadOnly Property Main As MainControl.uMainControl
-        Get
-            Return Member(mfrmMain, "ctrlMain")
-        End Get
-    End Property
-
-    Private Function Page(ByVal intNo As Integer) As Form
-        Return mfrmMain.MdiChildren(intNo)
-    End Function
+    Inherits AppHarness
 
     ' The value rows (uEditIfControl) of a page.
     Private Function Rows(ByVal intNo As Integer) As Object()
@@ -34,7 +21,7 @@ Public Class TransferTests
     Private Sub RunJob(ByVal strButton As String, ByVal strEnd As String, Optional ByVal intMs As Integer = 30000)
         Dim objButton As Object = Member(mfrmMain, strButton)
         objButton.PerformClick()
-        Assert.True(WaitFor(Function() mobjApp.mstrBoxes.Contains(strEnd), intMs), "no """ & strEnd & """: " & String.Join(" | ", mobjApp.mstrBoxes))
+        Assert.True(WaitFor(Function() mstrBoxes.Contains(strEnd), intMs), "no """ & strEnd & """: " & String.Join(" | ", mstrBoxes))
     End Sub
 
     ' Asks the stand-in for one value over the program's own link (between jobs).
@@ -51,7 +38,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub ReadShowsTheInstrumentsValuesAndMarksARefusedRowLime()
-        mfrmMain = mobjApp.StartApp("--set PS=00001 --set SS=00123 --set TEI=00001 --set PRO=00005 --nak PVS")
+        StartApp("--set PS=00001 --set SS=00123 --set TEI=00001 --set PRO=00005 --nak PVS")
         DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
         Dim prg As ToolStripProgressBar = DirectCast(Member(mfrmMain, "stbMain"), StatusStrip).Items("prgStatus")
         Dim intMax As Integer
@@ -71,7 +58,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub WriteSendsTheRowsAndTheProgramAndMarksARefusedRowRed()
-        mfrmMain = mobjApp.StartApp("--nak TEI")
+        StartApp("--nak TEI")
         DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
         Dim row() As Object = Rows(3)
         row(1).IsNumericValue = 45.6D
@@ -85,7 +72,7 @@ Public Class TransferTests
         grid.Rows(1).Cells(0).Value = "12.5" ' pattern 1 step 2 temperature and time
         grid.Rows(1).Cells(1).Value = "2"
         RunJob("btnWrite", "Write: Writing process completed.", 60000)
-        Assert.Contains(mobjApp.mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
+        Assert.Contains(mstrBoxes, Function(s) s.StartsWith("Communication error: Received NAK.") AndAlso s.Contains("ID = TEI"))
         Assert.Equal(Drawing.Color.Red, Member(row(2), "chkSelect").BackColor)
         Assert.Equal(Drawing.Color.Red, PageButton(3).BackColor)
         Assert.Equal(Drawing.Color.Lime, grid.Rows(1).Cells(0).Style.BackColor) ' written (SENDED)
@@ -108,7 +95,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub RunStartAndStopRunTheInstrumentWithControlsDisabledMeanwhile()
-        mfrmMain = mobjApp.StartApp("")
+        StartApp("")
         Dim tsp As ToolStrip = Member(mfrmMain, "tspMain")
         For Each strButton As String In {"mbtnRun", "mbtnEnd"}
             Member(mfrmMain, strButton).PerformClick()
@@ -120,7 +107,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub AutoTuningStartAndStopReachTheInstrument()
-        mfrmMain = mobjApp.StartApp("")
+        StartApp("")
         RunJob("btnAtStart", "Auto-Tuning: AT started.", 5000)
         Assert.Equal("00003", Ask(" MD")) ' auto-tuning
         RunJob("btnAtStop", "Auto-Tuning: AT stopped.", 5000)
@@ -129,14 +116,14 @@ Public Class TransferTests
 
     <Fact>
     Public Sub CancelStopsARunningReadAndFreesTheComPageOtherwise()
-        mfrmMain = mobjApp.StartApp("")
+        StartApp("")
         Member(mfrmMain, "btnRead").PerformClick()
         Assert.True(WaitFor(Function() Main.MainStatus = 11, 15000), "the read did not reach the program") ' GetProgram
         RunJob("mbtnCancel", "Process interrupted: Read or write process was interrupted.", 3000)
         Assert.Equal(0, Main.MainStatus)
         Assert.True(DirectCast(Member(mfrmMain, "tspMain"), ToolStrip).Enabled)
         WaitFor(Function() False, 1500)
-        Assert.DoesNotContain("Read: Reading process completed.", mobjApp.mstrBoxes)
+        Assert.DoesNotContain("Read: Reading process completed.", mstrBoxes)
 
         ' A connection test to an address that does not answer holds the page and the link until Cancel.
         DirectCast(Member(Page(0), "txtSndCmd"), TextBox).Text = "02RPV1"
@@ -146,10 +133,6 @@ Public Class TransferTests
         Member(mfrmMain, "mbtnCancel").PerformClick()
         Assert.True(grp.Enabled)
         Assert.Equal("00000", Ask(" MD")) ' the link is free again
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjApp.Dispose()
     End Sub
 
 End Class

@@ -1,62 +1,37 @@
-Imports System.Diagnostics
 Imports System.IO
-Imports System.Reflection
 Imports C1.Win.C1Chart
 Imports SystemDef.SystemDefWrap
 
 Imports SerialLink.Tests
-Imports SerialLink.Tests.SerialLinkTests
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>The trend window's jobs against the instrument stand-in (stubs/instrument/instrument.py)
-''' on COM&lt;n&gt; in the test's folder: a run from Start to Stop, run/stop of the instrument, the
-''' communication errors, the data file and TrendPara.txt, the window copy and its printed page.</summary>
+''' <summary>The trend window's jobs against the instrument stand-in on COM&lt;n&gt; in the test's
+''' folder: a run from Start to Stop, run/stop of the instrument, the communication errors, the data
+''' file and TrendPara.txt, the window copy and its printed page. Boxes and dialogs are answered by
+''' the harness (the settings dialog with the values in mdicSet).</summary>
 Public Class TrendRunTests
-    Implements IDisposable
+    Inherits AppHarness
 
-    Private Const ANY As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly mstrOldDir As String = Environment.CurrentDirectory
-    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "trendrun" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mfrmHost As New Form
-    Private ReadOnly mtmrBoxes As New Timer With {.Interval = 100}
-    Private ReadOnly mstrBoxes As New List(Of String)
-    Private mobjInstrument As Process
     Private mWnd As Trend.fWndTrend
 
+    ' The window reads and writes TrendPara.txt in the working folder: the test's own.
     Public Sub New()
-        Directory.CreateDirectory(mstrDir)
         Environment.CurrentDirectory = mstrDir
-        AddHandler mtmrBoxes.Tick, AddressOf AnswerBoxes
-        mtmrBoxes.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         If mWnd IsNot Nothing AndAlso Info("blnTrend") Then Click("btnTest")
-        mtmrBoxes.Dispose()
         mWnd?.Dispose()
-        mfrmHost.Dispose()
-        If mobjInstrument IsNot Nothing Then mobjInstrument.StandardInput.Close() : mobjInstrument.WaitForExit(3000)
         Environment.CurrentDirectory = mstrOldDir
-        Directory.Delete(mstrDir, True)
-    End Sub
-
-    ''' <summary>Starts the stand-in with strArgs on COM&lt;intPort&gt; in the test's folder (once).</summary>
-    Private Sub StartInstrument(ByVal intPort As Integer, ByVal strArgs As String)
-        If intPort > 0 AndAlso mobjInstrument Is Nothing Then mobjInstrument = SerialLinkTests.StartInstrument(mstrDir, intPort, strArgs)
+        MyBase.Dispose()
     End Sub
 
     ''' <summary>Opens the trend window (it reads TrendPara.txt from the folder) on a uMainControl
     ''' linked to the stand-in on COM&lt;intPort&gt;; port 0: no stand-in.</summary>
     Private Sub OpenWindow(ByVal intPort As Integer, Optional ByVal strArgs As String = "")
-        StartInstrument(intPort, strArgs)
-        Dim ctrl As New MainControl.uMainControl
-        mfrmHost.Controls.Add(ctrl)   ' replies come back through BeginInvoke
-        mfrmHost.Show()
-        Dim udt As cSystemDef.COM_SETTINGS
-        udt.intPortNo = intPort : udt.intAddr = 1 : udt.intBcc = 1 : udt.intBaudrate = 9600 : udt.intDataLen = 8
-        udt.strParity = "N" : udt.intStopBit = 2 : udt.intTimeOut = 1000 : udt.intMaxRetry = 1 : udt.intRetryInterval = 1000
-        ctrl.ComSettings = udt
+        Dim ctrl As MainControl.uMainControl = OpenMain(intPort, strArgs)
         Dim udtTrans As New cSystemDef.TransToTrendInfo
         udtTrans.intOsLanguage = 1 : udtTrans.strOsDecimalSymbol = "." : udtTrans.strOSCsvSeparator = ","
         mWnd = New Trend.fWndTrend(udtTrans)
@@ -65,46 +40,13 @@ Public Class TrendRunTests
         WaitFor(Function() False, 300)
     End Sub
 
-    ''' <summary>Answers each message box (Yes or OK), file dialog (the path in mstrFile) and the
-    ''' settings dialog (the values in mdicSet, by control name).</summary>
-    Private mstrFile As String
-    Private ReadOnly mdicSet As New Dictionary(Of String, Object)
-    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
-            Dim ctls = AllControls(frm).ToList()
-            For Each ctl In ctls.Where(Function(c) mdicSet.ContainsKey(c.Name))
-                If TypeOf ctl Is NumericUpDown Then
-                    DirectCast(ctl, NumericUpDown).Value = mdicSet(ctl.Name)
-                ElseIf TypeOf ctl Is ComboBox Then
-                    DirectCast(ctl, ComboBox).SelectedIndex = mdicSet(ctl.Name)
-                ElseIf TypeOf ctl Is Button Then
-                    ctl.BackColor = mdicSet(ctl.Name)
-                Else
-                    ctl.Text = mdicSet(ctl.Name)
-                End If
-            Next
-            Dim cboName = ctls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-            If cboName IsNot Nothing Then cboName.Text = mstrFile
-            mstrBoxes.Add(frm.Text & ": " & String.Join(" ", ctls.OfType(Of Label).Select(Function(l) l.Text)))
-            Dim btn = ctls.OfType(Of Button).FirstOrDefault(Function(b) {"Yes", "OK", "Save", "Open"}.Contains(b.Text.Replace("&", "")))
-            If btn IsNot Nothing Then btn.PerformClick() Else frm.Close()
-        Next
-    End Sub
-
     Private Function Find(Of T As Control)(ByVal strName As String) As T
         Return DirectCast(mWnd.Controls.Find(strName, True)(0), T)
     End Function
 
-    Private Sub Click(ByVal strButton As String)
+    Private Overloads Sub Click(ByVal strButton As String)
         Find(Of Button)(strButton).PerformClick()
     End Sub
-
-    ''' <summary>A private field of the window (WithEvents fields are properties).</summary>
-    Private Function Field(ByVal strName As String) As Object
-        Dim prop = GetType(Trend.fWndTrend).GetProperty(strName, ANY)
-        If prop IsNot Nothing Then Return prop.GetValue(mWnd)
-        Return GetType(Trend.fWndTrend).GetField(strName, ANY).GetValue(mWnd)
-    End Function
 
     ''' <summary>A field of the trend module's gTrendInfo; with intSlot, of AIData (0-15) or DOData (16-22).</summary>
     Private Shared Function Info(ByVal strName As String, Optional ByVal intSlot As Integer = -1) As Object
@@ -153,7 +95,7 @@ Public Class TrendRunTests
 
         Click("btnTest")
         Assert.False(CBool(Info("blnTrend")))
-        Assert.Null(Field("mTMeasure"))
+        Assert.Null(Member(mWnd, "mTMeasure"))
         Assert.Equal("Start", Find(Of Button)("btnTest").Text)
         Dim intLast = CInt(Info("intDataIndex"))
         WaitFor(Function() False, 1500)
@@ -176,7 +118,7 @@ Public Class TrendRunTests
     Public Sub CommunicationErrorsAreListedAndMarkedOnTheChart()
         OpenWindow(53, "--nak MV1 --nak OM1")
         StartRun(2)
-        Dim frmErr = DirectCast(Field("mfrmErrorMsg"), Form)
+        Dim frmErr = DirectCast(Member(mWnd, "mfrmErrorMsg"), Form)
         Assert.NotNull(frmErr)
         Assert.True(DirectCast(frmErr.Controls.Find("lstMsg", True)(0), ListBox).Items.Count >= 4)
         ' MV1 (AI 2) and relay 1 (DO 0) hold the NAK marker and draw no point; PV1 and SV are drawn.
@@ -194,10 +136,10 @@ Public Class TrendRunTests
         Click("btnTest")
         Dim decSV = DirectCast(Info("decData", 1), Decimal())(1)
         Dim intLast = CInt(Info("intDataIndex"))
-        mstrFile = Path.Combine(mstrDir, "sub", "run.CSV")
-        Directory.CreateDirectory(Path.GetDirectoryName(mstrFile))
+        mstrFileAnswer = Path.Combine(mstrDir, "sub", "run.CSV")
+        Directory.CreateDirectory(Path.GetDirectoryName(mstrFileAnswer))
         Click("btnWrite")
-        Assert.True(File.Exists(mstrFile), "not saved; boxes: " & String.Join(" | ", mstrBoxes))
+        Assert.True(File.Exists(mstrFileAnswer), "not saved; boxes: " & String.Join(" | ", mstrBoxes))
         Assert.EndsWith("File name: run.CSV", Find(Of C1Chart)("ChartAI").ChartArea.AxisX.Text)
 
         ' A new window in the folder opens the file: the buffer and the charts hold the saved run.
@@ -255,17 +197,13 @@ Public Class TrendRunTests
     End Sub
     <Fact>
     Public Sub SelectTrendOpensTheWindowInPlaceOfTheMainWindowAndClosingBringsItBack()
-        StartInstrument(1, "")   ' the port of a new settings file
-        Dim frmMain As New AppExe.fMdiMain
-        frmMain.Show()
-        WaitFor(Function() False, 1500)
-        DirectCast(frmMain.GetType().GetProperty("mnuSelectTrend", ANY).GetValue(frmMain), ToolStripMenuItem).PerformClick()
+        Dim frmMain As Form = StartApp()
+        Click(frmMain, "mnuSelectTrend")
         Dim frmTrend = Application.OpenForms.OfType(Of Trend.fWndTrend).Single()
         Assert.True(WaitFor(Function() frmTrend.Visible AndAlso Not frmMain.Visible, 2000), "main window not hidden")
         frmTrend.Close()
         Assert.True(frmMain.Visible)
         Assert.True(frmTrend.IsDisposed)
-        frmMain.Dispose()
     End Sub
     <Fact>
     Public Sub UndoKeepsAnAutomaticAxisOpen()

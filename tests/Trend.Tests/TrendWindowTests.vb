@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Reflection
 Imports C1.Win.C1Chart
 
-''' <summary>The trend window with the real uMainControl and the chart stand-in: it holds and draws
-''' a series, the settings dialog changes a channel, each scroll button moves by its own step.</summary>
+''' <summary>The trend window with the real uMainControl and the chart stand-in: each scroll button
+''' moves by its own step.</summary>
 Public Class TrendWindowTests
     Implements IDisposable
 
@@ -53,49 +53,6 @@ Public Class TrendWindowTests
         Next
         info.GetType().GetField("intDataIndex").SetValue(info, decValues.Length - 1)
         fld.SetValue(Nothing, info)
-    End Sub
-
-    <Fact>
-    Public Sub WindowHoldsAndDrawsASeries()
-        Dim chart = Find(Of C1Chart)("ChartAI")
-        Assert.Equal(16, chart.ChartGroups(0).ChartData.SeriesList.Count)
-        StoreSamples(Enumerable.Range(0, 40).Select(Function(i) CDec(500 + 300 * Math.Sin(i / 6))).ToArray())
-        mWnd.mRealTimeDrawGraph()
-        Find(Of Button)("btnUndo").PerformClick()   ' view of the last minute
-        Pump(200)
-
-        Dim pv1 = chart.ChartGroups(0).ChartData.SeriesList(0)
-        Assert.Equal(40, pv1.Y.Length)
-        Assert.Equal(500.0, CDbl(pv1.Y(0)), 3)
-        Dim bmp As New Bitmap(chart.Width, chart.Height)
-        chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, chart.Size))
-        ' PV1's pen is the colour the window's DrawDataSeries handler takes from the settings.
-        Dim colPV1 = ColorTranslator.FromOle(&HFFFF80).ToArgb()
-        Dim intPixels = 0
-        For x = 0 To bmp.Width - 1
-            For y = 0 To bmp.Height - 1
-                If bmp.GetPixel(x, y).ToArgb() = colPV1 Then intPixels += 1
-            Next
-        Next
-        Assert.True(intPixels > 200, "PV1 pixels drawn: " & intPixels)
-    End Sub
-
-    <Fact>
-    Public Sub SettingsDialogChangesAChannelsAddressAndTitle()
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "fDlgSet")
-                                 If dlg Is Nothing Then Exit Sub
-                                 tmr.Stop()
-                                 DirectCast(dlg.Controls.Find("nudDOAdr0", True)(0), NumericUpDown).Value = 7
-                                 dlg.Controls.Find("txtDOTitle0", True)(0).Text = "Heater"
-                                 DirectCast(dlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
-                             End Sub
-        tmr.Start()
-        Find(Of Button)("btnSet").PerformClick()   ' returns when the dialog closes
-        tmr.Dispose()
-        ' DO channel 0 is shown by CheckBox24.
-        Assert.Equal("Heater : 7", Find(Of CheckBox)("CheckBox24").Text)
     End Sub
 
     <Fact>

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace WelveDor.Tests;
 
-/// <summary>Issue 9: one player, the mod in the example host.</summary>
+/// <summary>One player, the mod in the example host.</summary>
 public class MenuTests
 {
     const string Main = "page Main Menu (font Yellow Banana SDF)\n";

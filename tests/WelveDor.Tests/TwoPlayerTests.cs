@@ -3,7 +3,7 @@ using Xunit;
 
 namespace WelveDor.Tests;
 
-/// <summary>Issue 10: two players, each the mod in its own example host, Alice hosting and Bob joining.</summary>
+/// <summary>Two players, each the mod in its own example host, Alice hosting and Bob joining.</summary>
 public class TwoPlayerTests : IDisposable
 {
     readonly Player alice = new(301, "Alice");

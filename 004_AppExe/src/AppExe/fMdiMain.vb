@@ -765,9 +765,13 @@ Public Class fMdiMain
                 ' InitLoader resets the limits, so the file's decimal point must be applied after
                 ' it. The device's limits are put back until its new reply, or the rows would hold
                 ' the file's values to the reset ones.
-                Dim intDP As Integer = mclsLimitParam.ValDP, decSLH As Decimal = mclsLimitParam.ValSLH, decSLL As Decimal = mclsLimitParam.ValSLL
+                Dim intDP As Integer = mclsLimitParam.ValDP
+                Dim decSLH As Decimal = mclsLimitParam.ValSLH
+                Dim decSLL As Decimal = mclsLimitParam.ValSLL
                 InitLoader()
-                mclsLimitParam.ValDP = intDP : mclsLimitParam.ValSLH = decSLH : mclsLimitParam.ValSLL = decSLL
+                mclsLimitParam.ValDP = intDP
+                mclsLimitParam.ValSLH = decSLH
+                mclsLimitParam.ValSLL = decSLL
                 frmComSettings = DirectCast(gfrmMdiChild(0), fWndComSettings)
                 frmSEt01 = DirectCast(gfrmMdiChild(3), fWndSEt01)
                 frmSEt02 = DirectCast(gfrmMdiChild(4), fWndSEt02)

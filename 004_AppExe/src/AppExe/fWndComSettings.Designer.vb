@@ -118,7 +118,7 @@ Partial Class fWndComSettings
         Me.grp09.TabIndex = 2
         Me.grp09.TabStop = False
         Me.grp09.Text = "Version"
-        Me.grp09.Visible = True
+        Me.grp09.Visible = False
         '
         'lblVer
         '
