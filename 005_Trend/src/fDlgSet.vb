@@ -148,6 +148,10 @@ Public Class fDlgSet
                 mcboAIAxis(i).Items.AddRange(New Object() {mGetLangText("左", "L"), mGetLangText("右", "R")})
                 mcboAIItem(i).SelectedIndex = .AISet(i).intSelIdx
                 mnudAIAdr(i).Value = Math.Max(TREND_ADRMIN, Math.Min(TREND_ADRMAX, .AISet(i).intAdr))
+                ' A run polls the items and addresses the instrument was given at Start: while
+                ' monitoring they stay as they are.
+                mcboAIItem(i).Enabled = Not gTrendInfo.blnTrend
+                mnudAIAdr(i).Enabled = Not gTrendInfo.blnTrend
                 mcboAIAxis(i).SelectedIndex = If(.AISet(i).intYAxis = YAXIS.AXISRIGHT, 1, 0)
                 mbtnAIColor(i).BackColor = .AISet(i).objColor
             Next
@@ -157,6 +161,8 @@ Public Class fDlgSet
                 Next
                 mcboDOItem(i).SelectedIndex = .DOSet(i).intSelIdx
                 mnudDOAdr(i).Value = Math.Max(TREND_ADRMIN, Math.Min(TREND_ADRMAX, .DOSet(i).intAdr))
+                mcboDOItem(i).Enabled = Not gTrendInfo.blnTrend
+                mnudDOAdr(i).Enabled = Not gTrendInfo.blnTrend
                 mbtnDOColor(i).BackColor = .DOSet(i).objColor
                 mtxtDOTitle(i).Text = .DOSet(i).strTitle
             Next

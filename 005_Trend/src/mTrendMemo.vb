@@ -413,8 +413,7 @@ Module mTrendMemo
             If System.IO.File.Exists(strTempPath) = True Then
                 System.IO.File.Delete(strTempPath)
             End If
-            ' Written in code page 932 (Shift-JIS); TrendPara_LoadFile reads it back with
-            ' Encoding.Default.
+            ' Written in code page 932 (Shift-JIS), in which TrendPara_LoadFile reads it back.
             fs = New System.IO.StreamWriter(strTempPath, True, System.Text.Encoding.GetEncoding(932))
 
             strLabel = "CSVの区切り"
@@ -623,7 +622,7 @@ Module mTrendMemo
                 Exit Function
             End If
 
-            Dim fs As New System.IO.StreamReader(strTempPath, System.Text.Encoding.Default)
+            Dim fs As New System.IO.StreamReader(strTempPath, System.Text.Encoding.GetEncoding(932))
             ' The last character of each of the first two lines becomes the CSV separator and the
             ' decimal symbol. An empty line makes Substring throw, and the load ends in the Catch.
             If fs.Peek <> -1 Then
@@ -973,8 +972,7 @@ CONFIG_COLOR:
                 System.IO.File.Delete(strFileName)
             End If
 
-            ' Written in code page 932 (Shift-JIS); TrendData_LoadFile reads it back with
-            ' Encoding.Default.
+            ' Written in code page 932 (Shift-JIS), in which TrendData_LoadFile reads it back.
             fs = New System.IO.StreamWriter(strFileName, True, System.Text.Encoding.GetEncoding(932))
 
             ' Both strings start empty and get one separator-prefixed "chNN" entry for each
@@ -1306,7 +1304,7 @@ CONFIG_COLOR:
                 Return 0 ''Failed
             End If
 
-            Dim fs As New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
+            Dim fs As New System.IO.StreamReader(strFileName, System.Text.Encoding.GetEncoding(932))
 
             ' Runs only after the file has been found. A missing file therefore leaves the current
             ' data alone, while a read that fails from here on leaves gTrendInfo empty.

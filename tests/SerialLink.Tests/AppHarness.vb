@@ -130,13 +130,14 @@ Public Class AppHarness
         Return mfrmMain.MdiChildren(intNo)
     End Function
 
-    ' Answers each modal form: the controls named in mdicSet get their values, a file dialog the
-    ' path mstrFileAnswer; then Yes, OK, Save or Open is pressed (else the first button, else the
-    ' form is closed). Mono's message box keeps its text in msgbox_text.
+    ' Answers each modal form: the enabled controls named in mdicSet get their values (as a user
+    ' can give them), a file dialog the path mstrFileAnswer; then Yes, OK, Save or Open is pressed
+    ' (else the first button, else the form is closed). Mono's message box keeps its text in
+    ' msgbox_text.
     Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each frmBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
             Dim ctls As Control() = AllControls(frmBox).ToArray()
-            For Each ctl As Control In ctls.Where(Function(c) mdicSet.ContainsKey(c.Name))
+            For Each ctl As Control In ctls.Where(Function(c) mdicSet.ContainsKey(c.Name) AndAlso c.Enabled)
                 If TypeOf ctl Is NumericUpDown Then
                     DirectCast(ctl, NumericUpDown).Value = mdicSet(ctl.Name)
                 ElseIf TypeOf ctl Is ComboBox Then

@@ -132,6 +132,8 @@ Public Class TrendRunTests
     <Fact>
     Public Sub SavedDataFileOpensAgainIntoTheCharts()
         OpenWindow(54)
+        mdicSet.Add("txtLeftTitle", "温度")
+        Click("btnSet")
         StartRun(2)
         Click("btnTest")
         Dim decSV = DirectCast(Info("decData", 1), Decimal())(1)
@@ -151,12 +153,27 @@ Public Class TrendRunTests
         Assert.Equal(decSV, DirectCast(Info("decData", 1), Decimal())(1))
         Assert.Equal(CDbl(decSV), Ys(Series("ChartAI", 0, 1))(1))
         Assert.Equal(intLast + 1, Ys(Series("ChartDO", 0, 0)).Length)
+        Assert.Equal("温度", Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Text) ' the file is written in code page 932
+    End Sub
+
+    <Fact>
+    Public Sub SettingsChangedDuringARunKeepEachChannelsItemAndAddress()
+        OpenWindow(55)
+        StartRun(1)
+        mdicSet.Add("cboAIItem4", 1) ' PV1
+        mdicSet.Add("nudAIAdr4", 1)
+        mdicSet.Add("nudCircle", 2)
+        Click("btnSet")
+        Dim intLast As Integer = CInt(Info("intDataIndex"))
+        Assert.True(WaitFor(Function() CInt(Info("intDataIndex")) >= intLast + 2, 10000), "no samples after the settings")
+        Assert.Null(Member(mWnd, "mfrmErrorMsg")) ' no channel was polled at an address it was not given
+        Assert.Equal("2000", Find(Of TextBox)("txtPeriod").Text)
     End Sub
 
     <Fact>
     Public Sub SettingsAreSavedToTrendParaAndReadBack()
         OpenWindow(0)
-        mdicSet.Add("nudCircle", 3) : mdicSet.Add("nudLeftMax", 300) : mdicSet.Add("txtLeftTitle", "degC")
+        mdicSet.Add("nudCircle", 3) : mdicSet.Add("nudLeftMax", 300) : mdicSet.Add("txtLeftTitle", "温度")
         mdicSet.Add("cboAIAxis1", 1) : mdicSet.Add("btnAIColor0", Color.Blue)
         Click("btnSet")
         mWnd.Close()   ' writes TrendPara.txt
@@ -165,7 +182,7 @@ Public Class TrendRunTests
         OpenWindow(0)
         Assert.Equal("3000", Find(Of TextBox)("txtPeriod").Text)
         Assert.Equal(300.0, Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Max)
-        Assert.Equal("degC", Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Text)
+        Assert.Equal("温度", Find(Of C1Chart)("ChartAI").ChartArea.AxisY.Text) ' TrendPara.txt is written in code page 932
         Assert.EndsWith("( R )", Find(Of CheckBox)("CheckBox2").Text)
         Assert.Equal(Color.Blue.ToArgb(), Series("ChartAI", 0, 0).LineStyle.Color.ToArgb())
     End Sub
