@@ -49,6 +49,21 @@ Public Class TransferTests
         Return strData
     End Function
 
+    ' Presses a key in a box as the message loop hands it on: first as a dialog key (Tab moves
+    ' on), otherwise to the box itself, Enter then also as its character.
+    Private Shared Sub Press(ByVal txt As TextBox, ByVal key As Keys)
+        Dim msg As Message = Message.Create(txt.Handle, &H100, New IntPtr(key), IntPtr.Zero) ' WM_KEYDOWN
+        If txt.PreProcessMessage(msg) Then Return
+        Dim fnWndProc As Reflection.MethodInfo = GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        fnWndProc.Invoke(txt, {msg})
+        If key = Keys.Enter Then fnWndProc.Invoke(txt, {Message.Create(txt.Handle, &H102, New IntPtr(13), IntPtr.Zero)}) ' WM_CHAR
+    End Sub
+
+    ' The text box of a row's number.
+    Private Shared Function NumberBox(ByVal row As Object) As TextBox
+        Return DirectCast(Member(row, "nudValue"), Control).Controls.OfType(Of TextBox).First()
+    End Function
+
     <Fact>
     Public Sub ReadShowsTheInstrumentsValuesAndMarksARefusedRowLime()
         mfrmMain = mobjApp.StartApp("--set PS=00001 --set SS=00123 --set TEI=00001 --set PRO=00005 --nak PVS")
@@ -146,6 +161,20 @@ Public Class TransferTests
         Member(mfrmMain, "mbtnCancel").PerformClick()
         Assert.True(grp.Enabled)
         Assert.Equal("00000", Ask(" MD")) ' the link is free again
+    End Sub
+
+    ' A range message answered before the program page was ever shown leaves that page usable.
+    <Fact>
+    Public Sub AMessageBoxLeavesTheUnshownProgramPageEnabled()
+        mfrmMain = mobjApp.StartApp("")
+        PageButton(3).PerformClick()
+        Dim txt As TextBox = NumberBox(Rows(3)(1)) ' SvSv
+        txt.Focus()
+        txt.Text = "300"
+        Press(txt, Keys.Enter)
+        Assert.Contains("Check Input: The range of the SvSv had exceeded the upper 200 limit.", mobjApp.mstrBoxes)
+        PageButton(2).PerformClick()
+        Assert.True(Page(2).Enabled)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -89,8 +89,10 @@ Partial Public Class fWndProg
 
 #Region "イベント処理"
     Private Sub fWndProg_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
-        ' Passes every change of the form's Enabled state on to ControlEnabled.
-        ControlEnabled = Me.Enabled
+        ' Passes the form's own Enabled changes on to ControlEnabled. Under Mono a message box
+        ' disables the main window, and that change reaches this form through its parent; passed on,
+        ' it would become the form's own (ControlEnabled sets Me.Enabled) and outlast the box.
+        If Me.Parent Is Nothing OrElse Me.Parent.Enabled Then ControlEnabled = Me.Enabled
     End Sub
 
     Private Sub fWndProg_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
