@@ -177,6 +177,26 @@ Public Class TransferTests
         Assert.True(Page(2).Enabled)
     End Sub
 
+    ' After a Read the pattern of the selected tab (the instrument's pattern 2) is the one shown and
+    ' edited; pattern 1 keeps its own steps.
+    <Fact>
+    Public Sub AfterAReadTheSelectedTabsPatternIsShownAndEdited()
+        mfrmMain = mobjApp.StartApp("--set PRO=00003 --set PAT=00002")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        RunJob("btnRead", "Read: Reading process completed.")
+        PageButton(2).PerformClick()
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim tab As TabControl = Member(Page(2), "tabPattern")
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        Assert.Equal(1, tab.SelectedIndex)
+        grid.Rows(0).Cells(0).Value = "12.5"
+        tab.SelectedIndex = 0
+        Assert.Equal("0.0", grid.Rows(0).Cells(0).Value)
+        tab.SelectedIndex = 1
+        Assert.Equal("12.5", grid.Rows(0).Cells(0).Value)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjApp.Dispose()
     End Sub

@@ -562,6 +562,9 @@ Partial Public Class fWndProg
             '受信なら、パターン変更
             '送信なら、パターン選択状態のみ
             tabPattern.SelectedIndex = mctrlValueProg(intIdx).IsNumericValue - 1
+            ' A tab control with no window yet (its page or group never shown) keeps the index but
+            ' raises no SelectedIndexChanged, so the pattern is made the active one here too.
+            mProgramSetting.intIdx_ActivePatt = tabPattern.SelectedIndex
 
         End If
 
