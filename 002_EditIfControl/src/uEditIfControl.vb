@@ -1993,6 +1993,10 @@ Public Class uEditIfControl
         ' メッセージ表示済フラグをリセットする。
         mintMsgFlg = 0
 
+        ' Under Mono the box does not take a number typed with one key over a value the code had
+        ' set when it loses focus (only Enter takes it), so it is taken here, held to the limits.
+        nudControl.Value = Math.Min(Math.Max(intVal, nudControl.Minimum), nudControl.Maximum)
+
         '位相ノイズプロファイルの強制固定 2008.10.22
         If nudControl.Increment = 100 Then
 

@@ -197,6 +197,25 @@ Public Class TransferTests
         Assert.Equal("12.5", grid.Rows(0).Cells(0).Value)
     End Sub
 
+    ' A number typed over a program row's value (one key over the selected text) and left with
+    ' Tab is kept for the pattern.
+    <Fact>
+    Public Sub ANumberLeftWithTabIsKeptOnTheProgramPage()
+        mfrmMain = mobjApp.StartApp("")
+        PageButton(2).PerformClick()
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run: the pattern rows are shown
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim row As Object = Member(Page(2), "mctrlValuePattProg")(1) ' rPn of pattern 1
+        Dim txt As TextBox = NumberBox(row)
+        txt.Focus()
+        txt.Text = "5"
+        Press(txt, Keys.Tab)
+        Dim tab As TabControl = Member(Page(2), "tabPattern")
+        tab.SelectedIndex = 1
+        tab.SelectedIndex = 0
+        Assert.Equal(5D, row.IsNumericValue)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjApp.Dispose()
     End Sub
