@@ -36,6 +36,21 @@ Public Class TransferTests
         Return strData
     End Function
 
+    ' Presses a key in a box as the message loop hands it on: first as a dialog key (Tab moves
+    ' on), otherwise to the box itself, Enter then also as its character.
+    Private Shared Sub Press(ByVal txt As TextBox, ByVal key As Keys)
+        Dim msg As Message = Message.Create(txt.Handle, &H100, New IntPtr(key), IntPtr.Zero) ' WM_KEYDOWN
+        If txt.PreProcessMessage(msg) Then Return
+        Dim fnWndProc As Reflection.MethodInfo = GetType(TextBox).GetMethod("WndProc", ANY)
+        fnWndProc.Invoke(txt, {msg})
+        If key = Keys.Enter Then fnWndProc.Invoke(txt, {Message.Create(txt.Handle, &H102, New IntPtr(13), IntPtr.Zero)}) ' WM_CHAR
+    End Sub
+
+    ' The text box of a row's number.
+    Private Shared Function NumberBox(ByVal row As Object) As TextBox
+        Return DirectCast(Member(row, "nudValue"), Control).Controls.OfType(Of TextBox).First()
+    End Function
+
     <Fact>
     Public Sub ReadShowsTheInstrumentsValuesAndMarksARefusedRowLime()
         StartApp("--set PS=00001 --set SS=00123 --set TEI=00001 --set PRO=00005 --nak PVS")
@@ -133,6 +148,59 @@ Public Class TransferTests
         Member(mfrmMain, "mbtnCancel").PerformClick()
         Assert.True(grp.Enabled)
         Assert.Equal("00000", Ask(" MD")) ' the link is free again
+    End Sub
+
+    ' A range message answered before the program page was ever shown leaves that page usable.
+    <Fact>
+    Public Sub AMessageBoxLeavesTheUnshownProgramPageEnabled()
+        StartApp("")
+        PageButton(3).PerformClick()
+        Dim txt As TextBox = NumberBox(Rows(3)(1)) ' SvSv
+        txt.Focus()
+        txt.Text = "300"
+        Press(txt, Keys.Enter)
+        Assert.Contains("Check Input: The range of the SvSv had exceeded the upper 200 limit.", mstrBoxes)
+        PageButton(2).PerformClick()
+        Assert.True(Page(2).Enabled)
+    End Sub
+
+    ' After a Read the pattern of the selected tab (the instrument's pattern 2) is the one shown and
+    ' edited; pattern 1 keeps its own steps.
+    <Fact>
+    Public Sub AfterAReadTheSelectedTabsPatternIsShownAndEdited()
+        StartApp("--set PRO=00003 --set PAT=00002")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        RunJob("btnRead", "Read: Reading process completed.")
+        PageButton(2).PerformClick()
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim tab As TabControl = Member(Page(2), "tabPattern")
+        Dim grid As DataGridView = Member(Page(2), "dgdStep")
+        Assert.Equal(1, tab.SelectedIndex)
+        grid.Rows(0).Cells(0).Value = "12.5"
+        tab.SelectedIndex = 0
+        Assert.Equal("0.0", grid.Rows(0).Cells(0).Value)
+        tab.SelectedIndex = 1
+        Assert.Equal("12.5", grid.Rows(0).Cells(0).Value)
+    End Sub
+
+    ' A number typed over a program row's value (one key over the selected text) and left with
+    ' Tab is kept for the pattern.
+    <Fact>
+    Public Sub ANumberLeftWithTabIsKeptOnTheProgramPage()
+        StartApp("")
+        PageButton(2).PerformClick()
+        Rows(2)(0).IsComboSelectedIndex = 4 ' program run: the pattern rows are shown
+        Assert.True(WaitFor(Function() Main.MainStatus = 0, 5000))
+        Dim row As Object = Member(Page(2), "mctrlValuePattProg")(1) ' rPn of pattern 1
+        Dim txt As TextBox = NumberBox(row)
+        txt.Focus()
+        txt.Text = "5"
+        Press(txt, Keys.Tab)
+        Dim tab As TabControl = Member(Page(2), "tabPattern")
+        tab.SelectedIndex = 1
+        tab.SelectedIndex = 0
+        Assert.Equal(5D, row.IsNumericValue)
     End Sub
 
 End Class
