@@ -197,9 +197,8 @@ Partial Public Class fWndTrend
             ' of a second.
             If mTrendMemo.gTrendInfo.blnTrend Then mTrendMemo.gTrendInfo.dteTrendEnd = CDate(Format(Now, "yyyy/MM/dd HH:mm:ss"))
             mTrendMemo.TrendData_SaveFile(dlgSave.FileName)
-            ' Only the part after the last "\" or "/" is kept. With neither, LastIndexOfAny gives -1
-            ' and the whole name is used.
-            mTrendMemo.gTrendInfo.StrFileName = dlgSave.FileName.Substring(dlgSave.FileName.LastIndexOfAny("\/".ToCharArray()) + 1)
+            ' Only the file name is kept, without its folder.
+            mTrendMemo.gTrendInfo.StrFileName = IO.Path.GetFileName(dlgSave.FileName)
             SetTimeAxisTitle()
             ' A save made while monitoring doesn't mark the data as saved, so the unsaved-data
             ' prompt still appears at the next start.
@@ -229,7 +228,7 @@ Partial Public Class fWndTrend
             ' Only a return of 1 counts as a successful load. On any other result the current
             ' chart is left unchanged.
             If mTrendMemo.TrendData_LoadFile(dlgOpen.FileName) = 1 Then
-                mTrendMemo.gTrendInfo.StrFileName = dlgOpen.FileName.Substring(dlgOpen.FileName.LastIndexOfAny("\/".ToCharArray()) + 1)
+                mTrendMemo.gTrendInfo.StrFileName = IO.Path.GetFileName(dlgOpen.FileName)
                 mTrendMemo.SetParamDPValue()
                 mClearChartGraph()
                 SetDisplayParameter()

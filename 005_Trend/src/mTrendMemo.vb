@@ -956,9 +956,8 @@ CONFIG_COLOR:
 
         Try
 
-            ' The folder ends at the last "\" or "/"; a name with neither makes Substring throw, and
-            ' the save returns 0.
-            strTempPath = strFileName.Substring(0, strFileName.LastIndexOfAny("\/".ToCharArray()))
+            ' A name without a folder gives "", which CreateDirectory refuses, and the save returns 0.
+            strTempPath = IO.Path.GetDirectoryName(strFileName)
             ''check the directory is exist or not!
             If System.IO.Directory.Exists(strTempPath) = False Then
                 'If the directory doesn't exist, create it.
