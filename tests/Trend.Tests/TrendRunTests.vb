@@ -8,8 +8,8 @@ Imports SerialLink.Tests
 
 ''' <summary>The trend window's jobs against the instrument stand-in on COM&lt;n&gt; in the test's
 ''' folder: a run from Start to Stop, run/stop of the instrument, the communication errors, the data
-''' file and TrendPara.txt, the window copy and its printed page. Boxes and dialogs are answered by
-''' the harness (the settings dialog with the values in mdicSet).</summary>
+''' file and TrendPara.txt, the window copy and its printed page, the scroll buttons. Boxes and
+''' dialogs are answered by the harness (the settings dialog with the values in mdicSet).</summary>
 Public Class TrendRunTests
     Inherits AppHarness
 
@@ -230,5 +230,34 @@ Public Class TrendRunTests
         Click("btnUndo")
         Dim axY = Find(Of C1Chart)("ChartAI").ChartArea.AxisY
         Assert.True(axY.Max > axY.Min, "left axis " & axY.Min & ".." & axY.Max)
+    End Sub
+
+    ''' <summary>Puts samples in the trend module's buffer (the measuring thread's job): PV1 on AI channel 0, one a second up to now.</summary>
+    Private Shared Sub StoreSamples(ByVal decValues As Decimal())
+        Dim fld = GetType(Trend.fWndTrend).Assembly.GetType("Trend.mTrendMemo").GetField("gTrendInfo")
+        Dim info As ValueType = DirectCast(fld.GetValue(Nothing), ValueType)   ' not Object: VB would copy the box
+        Dim dteX = DirectCast(info.GetType().GetField("dteXData").GetValue(info), Date())
+        Dim aiData = DirectCast(info.GetType().GetField("AIData").GetValue(info), Array)
+        Dim decData = DirectCast(aiData.GetValue(0).GetType().GetField("decData").GetValue(aiData.GetValue(0)), Decimal())
+        Dim dteNow = Date.Now.AddSeconds(-decValues.Length)
+        For i = 0 To decValues.Length - 1
+            dteX(i) = dteNow.AddSeconds(i) : decData(i) = decValues(i)
+        Next
+        info.GetType().GetField("intDataIndex").SetValue(info, decValues.Length - 1)
+        fld.SetValue(Nothing, info)
+    End Sub
+
+    <Fact>
+    Public Sub EachScrollButtonMovesByItsOwnStep()
+        OpenWindow(0)
+        StoreSamples({1D})
+        Dim chartAI = Find(Of C1Chart)("ChartAI"), chartDO = Find(Of C1Chart)("ChartDO")
+        For Each mv In {("btnLeft3", -1.0), ("btnLeft2", -0.5), ("btnLeft1", -0.25), ("btnRight1", 0.25), ("btnRight2", 0.5), ("btnright3", 1.0)}
+            chartAI.ChartArea.AxisX.SetMinMax(100.0, 110.0)
+            Find(Of Button)(mv.Item1).PerformClick()
+            Assert.Equal(100 + 10 * mv.Item2, chartAI.ChartArea.AxisX.Min, 6)
+            Assert.Equal(110 + 10 * mv.Item2, chartAI.ChartArea.AxisX.Max, 6)
+            Assert.Equal(chartAI.ChartArea.AxisX.Min, chartDO.ChartArea.AxisX.Min, 6)
+        Next
     End Sub
 End Class
