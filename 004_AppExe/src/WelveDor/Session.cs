@@ -251,12 +251,13 @@ internal static class Session
             }
             foreach (var driver in actor.GetComponentsInChildren<InputDriver>(true))
             {
-                // Add returns false for a pointer already handled, so each driver is switched off
-                // and logged once.
-                if (driver == null || !fixedDrivers.Add(driver.Pointer))
+                // A driver already handled and still switched off is skipped, so each driver is
+                // switched off and logged once; a new driver at a reused pointer is still enabled.
+                if (driver == null || (!driver.enabled && fixedDrivers.Contains(driver.Pointer)))
                 {
                     continue;
                 }
+                fixedDrivers.Add(driver.Pointer);
                 // Release the local controller first, then stop the driver reading it.
                 try { driver.DisconnectController(); } catch { }
                 driver.enabled = false;
