@@ -21,6 +21,8 @@ namespace UnityEngine
 
         /// <summary>Stands for the native object's address: unique per object.</summary>
         public IntPtr Pointer { get; private set; }
+        /// <summary>Unique per object, as Unity's instance ids are.</summary>
+        public int GetInstanceID() => (int)(Pointer >> 4);
         public virtual string name { get; set; } = "";
 
         public Type GetIl2CppType() => GetType();

@@ -98,9 +98,9 @@ internal static class MenuFont
             t.font = font;
             t.fontSharedMaterial = StyledMaterial(src);
 
-            // Once per distinct pointer — this loop repeats every half second for as
-            // long as the menu is open.
-            if (logged.Add(t.Pointer))
+            // Once per label, by its instance id, which no later label gets — this loop repeats
+            // every half second for as long as the menu is open.
+            if (logged.Add(t.GetInstanceID()))
                 Util.Debug($"font -> '{t.text}' ({t.gameObject.name})");
         }
     }
@@ -110,8 +110,9 @@ internal static class MenuFont
         // Text without a material falls back to the font's own default.
         if (orig == null) return font.material;
 
-        // Cached by native pointer; a destroyed copy is rebuilt.
-        if (materials.TryGetValue(orig.Pointer, out var m) && m != null) return m;
+        // Cached by instance id, which no later material gets (a native pointer can be reused);
+        // a destroyed copy is rebuilt.
+        if (materials.TryGetValue(orig.GetInstanceID(), out var m) && m != null) return m;
 
         // Copying the original keeps its colours and effects while the atlas and size fields are
         // pointed at the new font.
@@ -125,7 +126,7 @@ internal static class MenuFont
         m.SetFloat("_GradientScale", font.atlasPadding + 1);
 
         Object.DontDestroyOnLoad(m);
-        materials[orig.Pointer] = m;
+        materials[orig.GetInstanceID()] = m;
         return m;
     }
 
@@ -155,6 +156,6 @@ internal static class MenuFont
         }
     }
 
-    private static readonly System.Collections.Generic.Dictionary<nint, UnityEngine.Material> materials = new();
-    private static readonly System.Collections.Generic.HashSet<nint> logged = new();
+    private static readonly System.Collections.Generic.Dictionary<int, UnityEngine.Material> materials = new();
+    private static readonly System.Collections.Generic.HashSet<int> logged = new();
 }
