@@ -12,7 +12,7 @@ Namespace SystemDefWrap
     ' "SystemDef.SystemDefWrap" (not "...cSystemDef"), so they cannot be nested in cSystemDef.
     ' ======================================================================================
 
-    ''' <summary>Second OS_LANGUAGE, seen only by 005_Trend/src/fWndTrend.5.vb (OS_LANG_JPN).
+    ''' <summary>Second OS_LANGUAGE, seen only by 005_Trend/src/fWndTrend.Events.vb (OS_LANG_JPN).
     ''' Compared there with TransToTrendInfo.intOsLanguage, whose Japanese value is 0.</summary>
     Public Enum OS_LANGUAGE As Integer
         OS_LANG_JPN = 0
@@ -25,7 +25,7 @@ Namespace SystemDefWrap
         GroupID_SET02 = 4      ' SEt02 page limits
     End Enum
 
-    ''' <summary>fWndProg.3.vb passes POSITIVE_NUM as intSet; it must select the program limits.</summary>
+    ''' <summary>fWndProg.Display.vb passes POSITIVE_NUM as intSet; it must select the program limits.</summary>
     Public Enum LIMIT_PARAM_KIND As Integer
         POSITIVE_NUM = 2       ' = GroupID_Type.GroupID_MODEBUS
     End Enum
@@ -76,7 +76,7 @@ Namespace SystemDefWrap
             Japanese_Language = 0  ' EditIfControl
             LANGUAGE_JAPANESE = 0  ' Trend mTrendMemo
             FC_JA_JP = 0           ' Trend fWndErrorMsg
-            JAPANESE = 0           ' Trend fWndTrend.4
+            JAPANESE = 0           ' Trend fWndTrend.Drawing
             enCountry_US = 1       ' designer of fWndProg (overwritten at run time)
         End Enum
 
@@ -94,7 +94,7 @@ Namespace SystemDefWrap
         End Enum
 
         ''' <summary>Send/receive status of an item. 0 none (white/yellow), 1 write error (red), 2 read
-        ''' error or sent (lime, the pages' "(G)Read Error"); same numbers as fWndProg.5
+        ''' error or sent (lime, the pages' "(G)Read Error"); same numbers as fWndProg.GridEvents
         ''' SetGrid*CellBackColor and uEditIfControl.SendStatus.</summary>
         Public Enum SEND_STATUS As Integer
             Send_NG = 0            ' returned by uEditIfControl.SendStatus for the default colour
