@@ -522,6 +522,11 @@ Public Class uMainControl
                         mintBlindState(intIdx) = 1
                     End If
                 Next
+                If intIdx > mstrSndCmd.Length - 1 Then
+                    mintCmdIdx = mstrSndCmd.Length - 1
+                    mintLoopCount = 3
+                    Call tmrDoKicker.Start()
+                End If
             Case 2
                 ' A reply for a different command is reported through OnGetParamError, but the
                 ' sequence still goes on to the blind read of the expected one.
@@ -655,12 +660,17 @@ Public Class uMainControl
                             Exit For
                         Else
                             RaiseEvent OnProgresStatusChanged(mintCmdIdx, mstrSndCmd.Length - 1)
+                            If cnt = mstrSndCmd.Length - 1 Then
+                                mintCmdIdx = cnt
+                                mintLoopCount = 3
+                                Call tmrDoKicker.Start()
+                            End If
                         End If
 
                     Next
                 Else
-                    ' All data written: jumping to 4 makes the next step the completion check.
-                    mintLoopCount = 4
+                    ' All data written: jumping to 3 makes the next step the completion check.
+                    mintLoopCount = 3
                     Call tmrDoKicker.Start()
                 End If
             Case 2
@@ -1490,6 +1500,7 @@ Public Class uMainControl
                 Call DoGetTrend()
                 Return 1
             Else
+                mintMainStatus = MAIN_STATE.Idle
                 Return 0
             End If
         Else
