@@ -222,6 +222,7 @@ Public Class uRs232cControl
                         CType(Me.mudtComSettings.intStopBit, StopBits)
 
                     'ポートデータ受信時のイベントを追加
+                    RemoveHandler Me.mobjPort.DataReceived, New SerialDataReceivedEventHandler(AddressOf SerialPort_DataReceived)
                     AddHandler Me.mobjPort.DataReceived, New SerialDataReceivedEventHandler(AddressOf SerialPort_DataReceived)
                     'ポート（プロセス）オープン
                     Me.mobjPort.Open()
@@ -326,14 +327,14 @@ Public Class uRs232cControl
     ''' <remarks></remarks>
     Private Function SendData(ByVal bytData As Byte()) As Integer
 
-        '再送バッファに保存
-        Me.mblnSendBuff = bytData
-
-        ' The retry buffer is saved before the idle check and before any BCC is added. ReDim
+        ' The retry buffer is saved after the idle check and before any BCC is added. ReDim
         ' Preserve below makes a new array, so the saved copy never holds a BCC and each resend
         ' computes it again.
         If ((0 < bytData.Length) _
             And (Me.mintComStatus = COM_STATUS.Idle)) Then
+
+            '再送バッファに保存
+            Me.mblnSendBuff = bytData
 
             Dim bytBcc As Byte
             ' CShort throws OverflowException for lengths above 32767.
@@ -503,14 +504,14 @@ Public Class uRs232cControl
                 End If
 
                 'データの読込み
-                intRecv = Me.mobjPort.ReadChar()
+                intRecv = Me.mobjPort.ReadByte()
 
                 '受信バッファに格納
-                Me.mstrInpBuff = Me.mstrInpBuff & Chr(intRecv)
+                Me.mstrInpBuff = Me.mstrInpBuff & ChrW(intRecv)
                 ' The whole buffer is encoded again after each character to test for a frame end.
                 ' A frame is complete when it has at least three bytes, starts with STX, and has
                 ' ETX last, or second to last when a BCC follows.
-                bytData = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(Me.mstrInpBuff)
+                bytData = System.Text.Encoding.GetEncoding("iso-8859-1").GetBytes(Me.mstrInpBuff)
 
                 'バッファのデータ数が3つ以上の場合チェック
                 If (bytData.Length > 2) Then
@@ -573,7 +574,7 @@ Public Class uRs232cControl
             ' Reply layout is STX, two address characters, ACK or NAK at index 3, command at 4 to
             ' 6, then data up to ETX. Byte and character indexes match only while every character
             ' is single-byte.
-            bytData = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(strData)
+            bytData = System.Text.Encoding.GetEncoding("iso-8859-1").GetBytes(strData)
 
             ' The host sees every framed reply here, before the BCC and ACK/NAK checks.
             strMessage = ConvByteToString(bytData)
@@ -603,6 +604,12 @@ Public Class uRs232cControl
 
             End If
 
+            If (bytData.Length < 4) Then
+                Me.mintComStatus = COM_STATUS.Idle
+                RaiseEvent OnReceivedFormatError()
+                Exit Sub
+            End If
+
             'ACKによる データ受信
             If bytData(3).Equals(ACK) Then
 
@@ -613,7 +620,7 @@ Public Class uRs232cControl
                     Case COM_STATUS.ReadRequest
 
                         '   読み込み正常を判断
-                        If (strData.Length > 7) Then
+                        If (strData.Length > 7) AndAlso (strData.IndexOf(Chr(ETX)) >= 7) Then
 
                             ' For example, STX "01" ACK "RD1" "12345" ETX gives strCommand "RD1"
                             ' and strMessage "12345".
@@ -623,7 +630,7 @@ Public Class uRs232cControl
 
                             ' IndexOf finds the first ETX, so a BCC byte after it is never part of
                             ' the data.
-                            strMessage = strData.Substring(7, intEtx - 7)
+                            strMessage = System.Text.Encoding.GetEncoding("Shift_JIS").GetString(bytData, 7, intEtx - 7)
 
                             Me.mintComStatus = COM_STATUS.Idle
 
