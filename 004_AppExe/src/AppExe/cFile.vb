@@ -203,7 +203,7 @@ Public Class cFile
 
         Dim strText As String
         Dim i As Integer
-        Dim objWrite As System.IO.StreamWriter
+        Dim objWrite As System.IO.StreamWriter = Nothing
         Dim strSplit() As String
         Dim intPattNum As Integer
         Dim intStpNum As Integer
@@ -220,7 +220,7 @@ Public Class cFile
             If (mstrCmd.Length = mstrData.Length AndAlso mstrCmd.Length = mintBlind.Length) Then
                 ' Written with code page 932, while LoadFile reads with the system default
                 ' encoding.
-                objWrite = New System.IO.StreamWriter(strFilePath, True, System.Text.Encoding.GetEncoding(932))   '文字コードを指定
+                objWrite = New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(932))   '文字コードを指定
                 strText = "Type and Version," & mstrWorkType & "," & mstrWorkVer
                 objWrite.WriteLine(strText)
                 strText = "DP," & mintValDP
@@ -284,6 +284,7 @@ Public Class cFile
             MessageBox.Show(strMsg, strCap, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             Debug.WriteLine("SaveFile Error:" & ex.ToString)
+            If objWrite IsNot Nothing Then objWrite.Close()
             If (System.IO.File.Exists(strFilePath)) Then System.IO.File.Delete(strFilePath)
             intRtn = 0
         End Try
@@ -308,7 +309,7 @@ Public Class cFile
         Dim strMsg As String
         Dim strCap As String = "読取りエラー"
         Dim strPatt As String
-        Dim objStream As System.IO.StreamReader
+        Dim objStream As System.IO.StreamReader = Nothing
         Dim Ex As System.Exception
 
         If (mMemo.gintOsLanguage <> mMemo.OS_LANGUAGE.JPN) Then
@@ -501,6 +502,8 @@ Public Class cFile
 
             Debug.WriteLine("LoadFile Error:" & Ex.ToString)
             LoadFile = 0
+        Finally
+            If objStream IsNot Nothing Then objStream.Close()
         End Try
     End Function
 
