@@ -550,12 +550,12 @@ Namespace AppExe
                             End If
                         ' With DP 2 or more, only a change from scaled to direct is handled. DP is
                         ' forced to 1 through ValDP, which raises OnValDPChanged, and the stored
-                        ' limits are multiplied by 0.1, so 12345 becomes 1234.5. A change from
-                        ' direct to scaled keeps the factor at 1.
+                        ' limits are multiplied by 10^-DP of the old DP, so 12345 with DP 2 becomes
+                        ' 123.45. A change from direct to scaled keeps the factor at 1.
                         Case Is > 1 ''小数点位置が２桁の場合
                             If IsInpType(mintValINP) = 1 And IsInpType(intValINP) = 0 Then
+                                dec = CDec(Math.Pow(10, -mintValDP))
                                 ValDP = 1
-                                dec = CDec(0.1)
                             End If
                     End Select
                     ' These writes and the clamps below go to the fields, not the properties, so
