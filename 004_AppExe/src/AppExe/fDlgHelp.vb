@@ -51,6 +51,7 @@ Public Class fDlgHelp
 
         ' Windowsを表示していない時に再度クリックした場合を考慮し、
         ' クローズの抑止と隠蔽化
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         e.Cancel = True
         ' Cancelling and hiding keeps the loaded image and the page and scroll state for the next
         ' Show.
@@ -213,6 +214,7 @@ Public Class fDlgHelp
         Dim point As System.Drawing.Point
 
         point = Me.splBase.Panel1.AutoScrollPosition
+        point.X = -point.X
         ' Only the vertical position is set; Y is given as a positive offset from the top of the
         ' panel content.
         point.Y = intValue
@@ -269,10 +271,12 @@ Public Class fDlgHelp
         g.DrawImage(Me.imgDocument, 0, 100, Me.late(Me.intIdx) * Me.imgDocument.Width, _
                                   Me.late(Me.intIdx) * Me.imgDocument.Height)
 
+        g.Dispose()
+
         Me.pctDocument.Visible = True
         ' Refresh raises Paint, which draws at the new scale and resizes the box to match.
         Me.pctDocument.Refresh()
-        Me.mintScroll = Me.splBase.Panel1.AutoScrollPosition.Y
+        Me.mintScroll = -Me.splBase.Panel1.AutoScrollPosition.Y
 
 
     End Sub
@@ -312,9 +316,11 @@ Public Class fDlgHelp
         g.DrawImage(Me.imgDocument, 0, 100, Me.late(Me.intIdx) * Me.imgDocument.Width, _
                                   Me.late(Me.intIdx) * Me.imgDocument.Height)
 
+        g.Dispose()
+
         Me.pctDocument.Visible = True
         Me.pctDocument.Refresh()
-        Me.mintScroll = Me.splBase.Panel1.AutoScrollPosition.Y
+        Me.mintScroll = -Me.splBase.Panel1.AutoScrollPosition.Y
 
 
     End Sub
@@ -463,6 +469,8 @@ Public Class fDlgHelp
     Private Sub splBase_MouseWheel(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles splBase.MouseWheel
 
         Dim intScroll As Integer
+
+        Me.mintScroll = -Me.splBase.Panel1.AutoScrollPosition.Y
 
         ' Scrolling down at the maximum does nothing; the empty branch only keeps that case out of
         ' the stepping below.
