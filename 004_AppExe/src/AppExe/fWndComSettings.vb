@@ -593,8 +593,8 @@ End Sub
             strNormal = "全非表示"
             strInverse = "全表示"
         Else
-            strNormal = "All B.on"
-            strInverse = "All B.off"
+            strNormal = "All B.off"
+            strInverse = "All B.on"
         End If
 
         If (chkObject.Checked = True) Then
@@ -689,6 +689,7 @@ End Sub
         ' Error responses also arrive for traffic this form did not send. They are acted on only
         ' while a manual request is outstanding.
         If (minSndManu = M_SND_CMD.IDLE) Then Exit Sub
+        minSndManu = M_SND_CMD.IDLE
 
         dlg = CType(gfrmMdiMain, fMdiMain)
 
@@ -702,6 +703,7 @@ End Sub
         Dim dlg As fMdiMain
 
         If (minSndManu = M_SND_CMD.IDLE) Then Exit Sub
+        minSndManu = M_SND_CMD.IDLE
 
         dlg = CType(gfrmMdiMain, fMdiMain)
 
@@ -728,8 +730,8 @@ End Sub
                 lblVer.Text = newCommand
 
         End Select
-        ' Back to idle, so later error and timeout events from polling are ignored. Only this
-        ' handler clears the outstanding request.
+        ' Back to idle, so later error and timeout events from polling are ignored. The error and
+        ' timeout handlers clear the outstanding request too.
         minSndManu = M_SND_CMD.IDLE
 
         dlg = CType(gfrmMdiMain, fMdiMain)
