@@ -690,9 +690,9 @@ Partial Public Class fWndProg
         limit.decMin = 1
         limit.intDecimalPlaces = 0
 
-        mctrlValue(0).IsNumericValue = 1
+        mctrlValueProg(0).IsNumericValue = 1
 
-        mctrlValue(0).LimitParam = limit
+        mctrlValueProg(0).LimitParam = limit
 
         '-----------------------------
 
