@@ -15,8 +15,8 @@ Public Class fWndSEt02
 
     ''' <summary>ラベル表示用単位文字列リスト</summary>
     Private mstrUnit(,) As String = { _
-        {"[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]"}, _
-        {"[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]"}}
+        {"[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]"}, _
+        {"[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]", "[°C,dig]", "[h,m]"}}
 
     ''' <summary>状態表示用コントロールクラス配列</summary>
     Private mctrlValue() As EditIfControl.uEditIfControl
