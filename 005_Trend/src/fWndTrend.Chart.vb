@@ -27,6 +27,7 @@ Partial Public Class fWndTrend
         ChartAI.ChartGroups(0).ChartData.SeriesList.Clear()
         ChartAI.ChartGroups(1).ChartData.SeriesList.Clear()
         ChartDO.ChartGroups(0).ChartData.SeriesList.Clear()
+        ChartDO.ChartGroups(1).ChartData.SeriesList.Clear()
 
         ' Points equal to Hole are not plotted and break the line, so -100000 marks a gap in the
         ' data.
@@ -515,9 +516,12 @@ Partial Public Class fWndTrend
 
         ' Pending paint messages are handled first so the copy shows the current screen.
         Application.DoEvents()
-        Dim g As Graphics
-        Dim ga As Graphics
+        Dim g As Graphics = Nothing
+        Dim ga As Graphics = Nothing
+        Dim desktopDc As IntPtr = IntPtr.Zero
+        Dim graphicDc As IntPtr = IntPtr.Zero
         Try
+            If bitmapImage IsNot Nothing Then bitmapImage.Dispose()
 
             g = Me.CreateGraphics
             'Bitmap image object which I’m going to export to graphics stream
@@ -525,8 +529,8 @@ Partial Public Class fWndTrend
 
             ga = Graphics.FromImage(bitmapImage)
 
-            Dim desktopDc As IntPtr = g.GetHdc
-            Dim graphicDc As IntPtr = ga.GetHdc
+            desktopDc = g.GetHdc
+            graphicDc = ga.GetHdc
 
             ' cover title bar and entire form
             Dim wid As Integer = (Me.Width - Me.ClientRectangle.Width) * 0.5
@@ -537,11 +541,14 @@ Partial Public Class fWndTrend
               -wid, -heigth, _
               SRCCOPY)
 
-            g.ReleaseHdc(desktopDc)
-            ga.ReleaseHdc(graphicDc)
         Catch ex As Exception
             ' On any failure bitmapImage is Nothing, and callers must check for it.
             bitmapImage = Nothing
+        Finally
+            If desktopDc <> IntPtr.Zero Then g.ReleaseHdc(desktopDc)
+            If graphicDc <> IntPtr.Zero Then ga.ReleaseHdc(graphicDc)
+            If ga IsNot Nothing Then ga.Dispose()
+            If g IsNot Nothing Then g.Dispose()
         End Try
     End Sub
 
