@@ -570,11 +570,11 @@ Partial Public Class fWndTrend
                 For intPos = intSIdx To intEIdx
                     ' These three codes are never plotted as values. They become a single -100000
                     ' point, below the -19999 clamp. None is stored while the series is empty, and
-                    ' none follows a -100000 already stored before this batch.
+                    ' none follows a -100000 already stored.
                     If gTrendInfo.AIData(i).decData(intPos) = 1000002 Or gTrendInfo.AIData(i).decData(intPos) = 1000000 Or gTrendInfo.AIData(i).decData(intPos) = 1000001 Then
-                        If j = 0 Then
+                        If j + intCnt = 0 Then
                             Continue For
-                        ElseIf aryDblY(j - 1) = -100000 Then
+                        ElseIf aryDblY(j + intCnt - 1) = -100000 Then
                             '前データは-100000なら、前データと同じ
                             Continue For
                         Else
@@ -642,9 +642,9 @@ Partial Public Class fWndTrend
                         intCnt = 0
                         For intPos = intSIdx To intEIdx
                             If gTrendInfo.DOData(i).decData(intPos) = 1000002 Or gTrendInfo.DOData(i).decData(intPos) = 1000000 Or gTrendInfo.DOData(i).decData(intPos) = 1000001 Then
-                                If j = 0 Then
+                                If j + intCnt = 0 Then
                                     Continue For
-                                ElseIf aryDblY(j - 1) = -100000 Then
+                                ElseIf aryDblY(j + intCnt - 1) = -100000 Then
                                     '前データは-100000なら、前データと同じ
                                     Continue For
                                 Else
