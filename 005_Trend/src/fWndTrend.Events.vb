@@ -259,6 +259,7 @@ Partial Public Class fWndTrend
         mTrendMemo.gTrendInfo.blnClearGraph = False
         frmSet = New fDlgSet
         Dim dlgResult As DialogResult = frmSet.ShowDialog()
+        frmSet.Dispose()
         If dlgResult = DialogResult.Cancel Then Exit Sub
 
         If intCircle <> mTrendMemo.gTrendSetting.intCircle Then
