@@ -79,6 +79,20 @@ Public Class SerialLinkTests
         Assert.False(blnAnswered)
     End Sub
 
+    ' A request refused while another is pending leaves the resend to the pending one.
+    <Fact>
+    Public Sub RefusedRequestDoesNotReplaceThePendingOnesResend()
+        Dim ctrl As Rs232cControl.uRs232cControl = OpenLink(46, "--addr 2", 1, 300)
+        Dim strSent As New List(Of String), blnTimeOut As Boolean
+        AddHandler ctrl.OnSendComplete, Sub(s) strSent.Add(s)
+        AddHandler ctrl.OnResponseTimeOut, Sub(s) blnTimeOut = True
+        Assert.Equal(1, ctrl.SendReadRequest(1, "PV1"))
+        Assert.Equal(0, ctrl.SendReadRequest(1, "SV1"))
+        Assert.True(WaitFor(Function() blnTimeOut, 3000), "no OnResponseTimeOut")
+        Assert.Equal(2, strSent.Count)
+        Assert.Contains("RPV1", strSent(1))
+    End Sub
+
     <Theory>
     <InlineData("00006", True)>
     <InlineData("00002", False)>

@@ -18,10 +18,12 @@ Public Class SettingsTests
 
     ' Jobs 1 and 2: Save As writes each row's value, blind and select flag, the decimal point and
     ' the model line; Open reads it back after the pages were reset (a value below the reset
-    ' limits too), and the model page gets the file's version (OnReadTypeComplete).
+    ' limits too), and the model page gets the file's version (OnReadTypeComplete). A temp file left
+    ' by an earlier failed save is not carried into the new one.
     <Fact>
     Public Sub SavedFileIsReadBackByOpen()
         StartApp()
+        File.WriteAllText(Path.Combine(mstrDir, "temp.csv"), "stale" & vbCrLf)
         Dim rowSS As EditIfControl.uEditIfControl = Row(3, "ctrlValue01")
         rowSS.IsSelectChecked = True
         rowSS.IsNumericValue = -10.5D
@@ -90,6 +92,14 @@ Public Class SettingsTests
         Click(mfrmMain, "mnuComSettings")
         Assert.True(Page(0).Visible)
         Assert.False(Page(4).IsDisposed)
+    End Sub
+
+    ' Job 4: SEt02 gives its wait zones the temperature unit and its wait times hours and minutes.
+    <Fact>
+    Public Sub SEt02ShowsWaitTimesInHoursAndMinutes()
+        StartApp()
+        Assert.Equal("[°C]", Row(4, "ctrlValue00").IsUnit)
+        Assert.Equal("[h,m]", Row(4, "ctrlValue01").IsUnit)
     End Sub
 
     ' Job 4: a step temperature typed above the upper limit SLH is held to it, and the step is
