@@ -31,9 +31,9 @@ Partial Public Class fWndTrend
 
         ' Points equal to Hole are not plotted and break the line, so -100000 marks a gap in the
         ' data.
-        ChartAI.ChartGroups(0).ChartData.Hole = -100000.0
-        ChartAI.ChartGroups(1).ChartData.Hole = -100000.0
-        ChartDO.ChartGroups(0).ChartData.Hole = -100000.0
+        ChartAI.ChartGroups(0).ChartData.Hole = CHART_HOLE
+        ChartAI.ChartGroups(1).ChartData.Hole = CHART_HOLE
+        ChartDO.ChartGroups(0).ChartData.Hole = CHART_HOLE
         Dim datY As C1.Win.C1Chart.ChartDataSeries
         Dim datY2 As C1.Win.C1Chart.ChartDataSeries
         Dim datYDO As C1.Win.C1Chart.ChartDataSeries
@@ -581,18 +581,18 @@ Partial Public Class fWndTrend
 
         ' The axis is clamped to -19999..29999 before labelling. Both bounds get both checks, so
         ' an auto-scaled axis beyond this range is cut back.
-        If sngYMin < -19999 Then
-            sngYMin = -19999
+        If sngYMin < TREND_AXISMIN Then
+            sngYMin = TREND_AXISMIN
         End If
-        If sngYMin > 29999 Then
-            sngYMin = 29999
+        If sngYMin > TREND_AXISMAX Then
+            sngYMin = TREND_AXISMAX
         End If
 
-        If sngYMax < -19999 Then
-            sngYMax = -19999
+        If sngYMax < TREND_AXISMIN Then
+            sngYMax = TREND_AXISMIN
         End If
-        If sngYMax > 29999 Then
-            sngYMax = 29999
+        If sngYMax > TREND_AXISMAX Then
+            sngYMax = TREND_AXISMAX
         End If
 
         axY.SetMinMax(sngYMin, sngYMax)

@@ -300,13 +300,13 @@ Partial Public Class fWndTrend
                 Min = ChartAI.ChartArea.AxisY.Min * mGraphRate(intGraphType)
                 Max = ChartAI.ChartArea.AxisY.Max * mGraphRate(intGraphType)
                 'Y軸の最小値は-19999
-                If Min < -19999 Then Min = -19999
+                If Min < TREND_AXISMIN Then Min = TREND_AXISMIN
                 'Y軸の最大値は29999
-                If Min > 29999 Then Min = 29999
+                If Min > TREND_AXISMAX Then Min = TREND_AXISMAX
                 'Y軸の最小値は-19999
-                If Max < -19999 Then Max = -19999
+                If Max < TREND_AXISMIN Then Max = TREND_AXISMIN
                 'Y軸の最大値は29999
-                If Max > 29999 Then Max = 29999
+                If Max > TREND_AXISMAX Then Max = TREND_AXISMAX
                 'Y軸の最小値はY軸の最大値より小さい
                 'Y軸の最大値はY軸の最小値より大きい
                 'そしてY軸の最小目盛りは0.0001以上
@@ -318,13 +318,13 @@ Partial Public Class fWndTrend
                 Min = ChartAI.ChartArea.AxisY2.Min * mGraphRate(intGraphType)
                 Max = ChartAI.ChartArea.AxisY2.Max * mGraphRate(intGraphType)
                 'Y軸の最小値は-19999
-                If Min < -19999 Then Min = -19999
+                If Min < TREND_AXISMIN Then Min = TREND_AXISMIN
                 'Y軸の最大値は29999
-                If Min > 29999 Then Min = 29999
+                If Min > TREND_AXISMAX Then Min = TREND_AXISMAX
                 'Y軸の最小値は-19999
-                If Max < -19999 Then Max = -19999
+                If Max < TREND_AXISMIN Then Max = TREND_AXISMIN
                 'Y軸の最大値は29999
-                If Max > 29999 Then Max = 29999
+                If Max > TREND_AXISMAX Then Max = TREND_AXISMAX
                 'Y軸の最小値はY軸の最大値より小さい
                 'Y軸の最大値はY軸の最小値より大きい
                 'そしてY軸の最小目盛りは0.0001以上
@@ -571,23 +571,23 @@ Partial Public Class fWndTrend
                     ' These three codes are never plotted as values. They become a single -100000
                     ' point, below the -19999 clamp. None is stored while the series is empty, and
                     ' none follows a -100000 already stored.
-                    If gTrendInfo.AIData(i).decData(intPos) = 1000002 Or gTrendInfo.AIData(i).decData(intPos) = 1000000 Or gTrendInfo.AIData(i).decData(intPos) = 1000001 Then
+                    If gTrendInfo.AIData(i).decData(intPos) = TREND_NODATA Or gTrendInfo.AIData(i).decData(intPos) = TREND_NAK Or gTrendInfo.AIData(i).decData(intPos) = TREND_ERROR Then
                         If j + intCnt = 0 Then
                             Continue For
-                        ElseIf aryDblY(j + intCnt - 1) = -100000 Then
+                        ElseIf aryDblY(j + intCnt - 1) = CHART_HOLE Then
                             '前データは-100000なら、前データと同じ
                             Continue For
                         Else
-                            dblV = -100000
+                            dblV = CHART_HOLE
                         End If
                     Else
                         dblV = gTrendInfo.AIData(i).decData(intPos)
                         ' Type-2 channels are mapped onto the axis of their group before clamping.
                         If gTrendSetting.AISet(i).intType = 2 Then dblV = convGdata(dblV, intGroup)
                         'Ｙ軸の最小値は-19999
-                        If dblV < -19999 Then dblV = -19999
+                        If dblV < TREND_AXISMIN Then dblV = TREND_AXISMIN
                         'Ｙ軸の最大値は29999
-                        If dblV > 29999 Then dblV = 29999
+                        If dblV > TREND_AXISMAX Then dblV = TREND_AXISMAX
                     End If
                     ' Skipped samples leave no hole, because intCnt counts only stored points. The
                     ' unused tail reserved above is trimmed afterwards.
@@ -641,14 +641,14 @@ Partial Public Class fWndTrend
 
                         intCnt = 0
                         For intPos = intSIdx To intEIdx
-                            If gTrendInfo.DOData(i).decData(intPos) = 1000002 Or gTrendInfo.DOData(i).decData(intPos) = 1000000 Or gTrendInfo.DOData(i).decData(intPos) = 1000001 Then
+                            If gTrendInfo.DOData(i).decData(intPos) = TREND_NODATA Or gTrendInfo.DOData(i).decData(intPos) = TREND_NAK Or gTrendInfo.DOData(i).decData(intPos) = TREND_ERROR Then
                                 If j + intCnt = 0 Then
                                     Continue For
-                                ElseIf aryDblY(j + intCnt - 1) = -100000 Then
+                                ElseIf aryDblY(j + intCnt - 1) = CHART_HOLE Then
                                     '前データは-100000なら、前データと同じ
                                     Continue For
                                 Else
-                                    dblV = -100000
+                                    dblV = CHART_HOLE
                                 End If
                             Else
                                 ' Each DO channel is lifted into its own band of height 2. Channel

@@ -54,15 +54,15 @@ Partial Public Class fWndTrend
                 ' Samples equal to 1000000, 1000001 or 1000002 are not plotted as values. A run of
                 ' them becomes one -100000 point, which breaks the line. Markers before the first
                 ' real sample are dropped.
-                If (mTrendMemo.gTrendInfo.AIData(i).decData(j) = 1000002) Or _
-                    (mTrendMemo.gTrendInfo.AIData(i).decData(j) = 1000000) Or _
-                    (mTrendMemo.gTrendInfo.AIData(i).decData(j) = 1000001) Then
+                If (mTrendMemo.gTrendInfo.AIData(i).decData(j) = TREND_NODATA) Or _
+                    (mTrendMemo.gTrendInfo.AIData(i).decData(j) = TREND_NAK) Or _
+                    (mTrendMemo.gTrendInfo.AIData(i).decData(j) = TREND_ERROR) Then
 
                     If intDataCnt = 0 Then Continue For
                     ' Only the first marker of a run is stored, so consecutive markers collapse
                     ' into a single break point.
-                    If sngY(intDataCnt - 1) = -100000 Then Continue For
-                    sngData = -100000
+                    If sngY(intDataCnt - 1) = CHART_HOLE Then Continue For
+                    sngData = CHART_HOLE
                 Else
                     sngData = System.Convert.ToDouble(mTrendMemo.gTrendInfo.AIData(i).decData(j))
                     If mTrendMemo.gTrendSetting.AISet(i).intType = 2 Then
@@ -70,8 +70,8 @@ Partial Public Class fWndTrend
                     End If
                     ' Real values are clamped to -19999..29999, so they can never equal the
                     ' -100000 break value. For example, 35000 is drawn as 29999.
-                    If sngData < -19999 Then sngData = -19999
-                    If sngData > 29999 Then sngData = 29999
+                    If sngData < TREND_AXISMIN Then sngData = TREND_AXISMIN
+                    If sngData > TREND_AXISMAX Then sngData = TREND_AXISMAX
                 End If
 
                 ' Skipped samples shrink the arrays, so each kept point takes its own timestamp
@@ -105,13 +105,13 @@ Partial Public Class fWndTrend
             ReDim sngXTmp(mTrendMemo.gTrendInfo.intDataIndex)
             intDataCnt = 0
             For j = 0 To mTrendMemo.gTrendInfo.intDataIndex
-                If (mTrendMemo.gTrendInfo.DOData(i).decData(j) = 1000002) Or _
-                    (mTrendMemo.gTrendInfo.DOData(i).decData(j) = 1000000) Or _
-                    (mTrendMemo.gTrendInfo.DOData(i).decData(j) = 1000001) Then
+                If (mTrendMemo.gTrendInfo.DOData(i).decData(j) = TREND_NODATA) Or _
+                    (mTrendMemo.gTrendInfo.DOData(i).decData(j) = TREND_NAK) Or _
+                    (mTrendMemo.gTrendInfo.DOData(i).decData(j) = TREND_ERROR) Then
 
                     If intDataCnt = 0 Then Continue For
-                    If sngY(intDataCnt - 1) = -100000 Then Continue For
-                    sngData = -100000
+                    If sngY(intDataCnt - 1) = CHART_HOLE Then Continue For
+                    sngData = CHART_HOLE
                 Else
                     ' Each DO channel is stacked in its own lane two units high: value + (6 - i) *
                     ' 2 + 1. Channel 0 sits at 13..14 and channel 6 at 1..2, so a 1 on channel 0

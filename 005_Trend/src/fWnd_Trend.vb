@@ -222,7 +222,7 @@ Public Class mThreadMeasure
                 Continue For
             ElseIf Not (mTrendMemo.gTrendSetting.AISet(intTempIdx01).blnCheck) Then
                 ' 1000002 marks a sample for an unchecked channel or an empty reading.
-                mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
+                mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_NODATA 'チェック
             Else
                 ' An "  END" reading is stored as zero.
                 If (strData(intTempIdx01) = "  END") Then
@@ -230,14 +230,14 @@ Public Class mThreadMeasure
                 End If
 
                 If (strData(intTempIdx01) = "") Then
-                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
+                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_NODATA 'チェック
                 ElseIf (strData(intTempIdx01) = "HHHHH") Then
-                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 99999
+                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_OVER
                 ElseIf (strData(intTempIdx01) = "LLLLL") Then
-                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = -99999
-                ElseIf (strData(intTempIdx01) = CDec(1000000).ToString) Then 'DMY処理
+                    mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_UNDER
+                ElseIf (strData(intTempIdx01) = TREND_NAK.ToString) Then 'DMY処理
                     mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx01))
-                ElseIf (strData(intTempIdx01) = CDec(1000001).ToString) Then 'DMY処理
+                ElseIf (strData(intTempIdx01) = TREND_ERROR.ToString) Then 'DMY処理
                     mTrendMemo.gTrendInfo.AIData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx01))
                 Else
                     ' Scales the raw string by the channel's decimal places, e.g. "12345" with
@@ -260,12 +260,12 @@ Public Class mThreadMeasure
             If (mTrendMemo.gTrendSetting.DOSet(intTempIdx01).intSelIdx <= 0) Then
                 Continue For
             ElseIf Not (mTrendMemo.gTrendSetting.DOSet(intTempIdx01).blnCheck) Then
-                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
+                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_NODATA 'チェック
             ElseIf (strData(intTempIdx02) = "") Then
-                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = 1000002 'チェック
-            ElseIf (strData(intTempIdx02) = CDec(1000000).ToString) Then 'DMY処理
+                mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = TREND_NODATA 'チェック
+            ElseIf (strData(intTempIdx02) = TREND_NAK.ToString) Then 'DMY処理
                 mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx02))
-            ElseIf (strData(intTempIdx02) = CDec(1000001).ToString) Then 'DMY処理
+            ElseIf (strData(intTempIdx02) = TREND_ERROR.ToString) Then 'DMY処理
                 mTrendMemo.gTrendInfo.DOData(intTempIdx01).decData(mTrendMemo.gTrendInfo.intDataIndex) = CDec(strData(intTempIdx02))
             Else
                 'データビット演算
