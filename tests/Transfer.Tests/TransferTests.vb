@@ -108,6 +108,17 @@ Public Class TransferTests
         Assert.Equal("2", grid.Rows(1).Cells(1).Value)
     End Sub
 
+    ' A negative run-mode temperature goes out as a sign and four digits, as a step's does.
+    <Fact>
+    Public Sub WriteSendsANegativeRunModeTemperatureInFiveCharacters()
+        StartApp("")
+        DirectCast(Member(Page(0), "chkSelectAll"), CheckBox).Checked = True
+        Rows(2)(0).IsComboSelectedIndex = 0 ' standard run
+        Rows(2)(1).IsNumericValue = -12.5D
+        RunJob("btnWrite", "Write: Writing process completed.", 60000)
+        Assert.Equal("-0125", Ask("SV1"))
+    End Sub
+
     <Fact>
     Public Sub RunStartAndStopRunTheInstrumentWithControlsDisabledMeanwhile()
         StartApp("")

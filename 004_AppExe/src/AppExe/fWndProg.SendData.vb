@@ -149,9 +149,9 @@ Partial Public Class fWndProg
         intIdxMode = mctrlValue(0).IsComboSelectedIndex
         GetValueRet(0) = Format(mctrlValue(0).IsComboValue, "00000")
         lngIdxCtrl = 1
-        ' Scaled to an integer by ValDP and written as five digits. For example, 25.5 with ValDP 1
-        ' gives "00255".
-        GetValueRet(lngIdxCtrl) = Format(mctrlValue(1).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000")
+        ' Scaled to an integer by ValDP and written as five characters. For example, 25.5 with ValDP
+        ' 1 gives "00255", and -12.5 a sign and four digits, "-0125", as a step's temperature.
+        GetValueRet(lngIdxCtrl) = Format(mctrlValue(1).IsNumericValue * (10 ^ mclsLimitParam.ValDP), "00000;-0000")
         lngIdxCtrl += 1
         ' Two combo parts are joined into five characters. For example, 12 and 5 give "01205".
         GetValueRet(lngIdxCtrl) = Format(mctrlValue(2).IsComboValue(0), "000") & Format(mctrlValue(2).IsComboValue(1), "00")
